@@ -220,7 +220,7 @@ L00:
 
 
         '　ソフトウェア初期実行
-        ProductInfo.Initialize("Fcode", "", "")
+        LicenseModule.Initialize("Fcode", "", "")
 
         '　認証レベル
 
@@ -631,13 +631,13 @@ L9:
 
         System.IO.Directory.CreateDirectory(OutputDirectory)
 
-        Files.DeleteOldFiles(OutputDirectory, AppSettings.ActiveOptions.KeepDays, "*.*", True)
+        Files.DeleteOldFiles(OutputDirectory, AppSettings.ActiveOptions.EncryptMode, "*.*", True)
 
         PwSetDirectory = Files.CreateUserFolder("Fcode", "PwSet")
 
         System.IO.Directory.CreateDirectory(PwSetDirectory)
 
-        Files.DeleteOldFiles(Files.CreateUserFolder("Fcode", ""), AppSettings.ActiveOptions.KeepDays, "*.*", False)
+        Files.DeleteOldFiles(Files.CreateUserFolder("Fcode", ""), AppSettings.ActiveOptions.EncryptMode, "*.*", False)
 
         Log.AppendAndFlush(0, "作業フォルダ確保 終了 作業フォルダ=" & WorkDirectory & "       出力フォルダ= " & OutputDirectory)
 
@@ -700,7 +700,7 @@ L9:
         ArchiveHelper.Normalize(AppSettings.ActiveOptions)
         AppSettings.SaveOptions(AppSettings.ActiveOptions)
 
-        Files.DeleteOldFiles(OutputDirectory, AppSettings.ActiveOptions.KeepDays, "*.*", True)
+        Files.DeleteOldFiles(OutputDirectory, AppSettings.ActiveOptions.EncryptMode, "*.*", True)
 
         Try
             If DoubleCipherDirectory.Trim <> DefaultDoubleCipherDirectory Then

@@ -15,7 +15,7 @@ Partial Module ArchiveFacade
     Private Sub EnsureCipher()
         ' The cipher is built lazily on the first call, and later calls reuse the same
         ' keyState.
-        If IsNothing(keyState.Provider) Then Cipher.Initialize(keyState, AppStartup.PublicKey)
+        If IsNothing(keyState.Provider) Then Cipher.Initialize(keyState, AppStartup.MachineKey)
     End Sub
 
     Public Function ProcessArchive(ByRef request As ExtraOptions) As Int32
@@ -98,7 +98,7 @@ Partial Module ArchiveFacade
                     Else
                         ' The AppSettings cipher state must be initialized before LoadEntry
                         ' reads the partner entry.
-                        Cipher.Initialize(AppSettings.CipherState, AppStartup.PublicKey)      'S150902 Json取得対応
+                        Cipher.Initialize(AppSettings.CipherState, AppStartup.MachineKey)      'S150902 Json取得対応
                         AppSettings.LoadEntry(fileHead.EntryCode, Partner)       'initFileHeadで取得済み
                         '詳細オブジェクト参照中に、参照オブジェクトが開放されない不具合有り  2011/02/04
                         If Partner.EntryCode.Trim = "" Then    '疑似エラー :
@@ -203,7 +203,7 @@ Partial Module ArchiveFacade
                 Return 7         'Cancel window 無し
             End If
         Else
-            Cipher.Initialize(AppSettings.CipherState, AppStartup.PublicKey)      'S150902 Json取得対応
+            Cipher.Initialize(AppSettings.CipherState, AppStartup.MachineKey)      'S150902 Json取得対応
             AppSettings.LoadEntry(fileHead.EntryCode, Partner)       'initFileHeadで取得済み       appList中キャッシュがあること
             '詳細オブジェクト参照中に、参照オブジェクトが開放されない不具合有り  2011/02/04
             If Partner.EntryCode.Trim = "" Then
@@ -244,7 +244,7 @@ Partial Module ArchiveFacade
                     Return 7         'Cancel window 無し
                 End If
             Else
-                Cipher.Initialize(AppSettings.CipherState, AppStartup.PublicKey)      'S150902 Json取得対応
+                Cipher.Initialize(AppSettings.CipherState, AppStartup.MachineKey)      'S150902 Json取得対応
                 AppSettings.LoadEntry(fileHead.EntryCode, Partner)       'initFileHeadで取得済み
                 If Partner.EntryCode.Trim = "" Then
                     MessageBox.Show("相手先が、登録されていません。" & vbCrLf _

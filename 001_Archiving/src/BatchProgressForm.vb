@@ -20,7 +20,7 @@ Public Class BatchProgressForm
         Dim desktopWidth As Integer = Screen.PrimaryScreen.Bounds.Width
         Me.Top = 0
 
-        If AppSettings.ActiveOptions.ProgressPosition = 1 Then
+        If AppSettings.ActiveOptions.BatProcessMode = 1 Then
             Me.Left = 0                  '//クライアント位置に設定
         Else
             Me.Left = desktopWidth - FormWidth

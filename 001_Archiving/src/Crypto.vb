@@ -28,15 +28,15 @@ Module Crypto
             If outF.Trim <> "" Then
                 lsx_dm = cls_bq.TestFolderWritable(outF)
                 If lsx_dm <> 0 Then
-                    If AppSettings.ActiveOptions.btg <> "" Then
-                        outF = AppSettings.ActiveOptions.btg
+                    If AppSettings.ActiveOptions.CompressFolderPath <> "" Then
+                        outF = AppSettings.ActiveOptions.CompressFolderPath
                     Else
                         outF = AppStartup.OutputDirectory
                     End If
                 End If
             Else
-                If AppSettings.ActiveOptions.btg <> "" Then
-                    outF = AppSettings.ActiveOptions.btg
+                If AppSettings.ActiveOptions.CompressFolderPath <> "" Then
+                    outF = AppSettings.ActiveOptions.CompressFolderPath
                 Else
                     outF = AppStartup.OutputDirectory
                 End If
@@ -57,7 +57,7 @@ Module Crypto
                 ' When but = 0 there is no progress bar. Otherwise FileCountBar becomes
                 ' EncryptZip's prgr_bar but EncryptFx's prgr_bar2, which EncryptFx passes on
                 ' as the last bar of PackFiles.
-                If AppSettings.ActiveOptions.but = 0 Then
+                If AppSettings.ActiveOptions.BatProcessMode = 0 Then
                     pos = EncryptZip(enmode, fnms, outF, Fcode_pass, Retb, Nothing, Nothing, Nothing)
                 Else
                     pos = EncryptZip(enmode, fnms, outF, Fcode_pass, Retb, Nothing,
@@ -67,7 +67,7 @@ Module Crypto
                 Return pos
             Case Else  '// Fx
                 WindowHost.ShowMainWindow()
-                If AppSettings.ActiveOptions.but = 0 Then
+                If AppSettings.ActiveOptions.BatProcessMode = 0 Then
                     pos = EncryptFx(enmode, fnms, outF, Fcode_pass, Retb, Nothing, Nothing, Nothing, Nothing)
                 Else
                     pos = EncryptFx(enmode, fnms, outF, Fcode_pass, Retb, Nothing,
@@ -103,10 +103,10 @@ Module Crypto
             If outb.Trim <> "" Then
                 lsx_out = outb
             Else
-                If AppSettings.ActiveOptions.bth = "" Then
+                If AppSettings.ActiveOptions.DeCompressFolderPath = "" Then
                     lsx_out = IO.Path.GetDirectoryName(fnmb)
                 Else
-                    lsx_out = AppSettings.ActiveOptions.bth
+                    lsx_out = AppSettings.ActiveOptions.DeCompressFolderPath
                 End If
             End If
 
@@ -125,7 +125,7 @@ Module Crypto
             Case 1  '// Zip形式
 
                 WindowHost.ShowMainWindow()
-                If AppSettings.ActiveOptions.but = 0 Then
+                If AppSettings.ActiveOptions.BatProcessMode = 0 Then
                     pos = DecryptZip(enmode, fnmb, lsx_out, Retb, Nothing, Nothing, Nothing)
                 Else
                     pos = DecryptZip(enmode, fnmb, lsx_out, Retb, Nothing,
@@ -136,7 +136,7 @@ Module Crypto
                 Return pos
             Case 2  '// Fx形式
                 WindowHost.ShowMainWindow()
-                If AppSettings.ActiveOptions.but = 0 Then
+                If AppSettings.ActiveOptions.BatProcessMode = 0 Then
                     pos = DecryptFx(enmode, fnmb, lsx_out, Retb, Nothing, Nothing, Nothing, Nothing)
                 Else
                     ' Here FileCountBar goes in as prgr_bar and reaches UnpackArchive as the
@@ -231,7 +231,7 @@ Module Crypto
         End If
 
 
-        ipas_1 = obj_z7.CompressFiles(lsx_out, fnms, inf_name, True, Nothing, "", f_o_fl, prgr, AppSettings.ActiveOptions.buk, AppSettings.ActiveOptions.bul)
+        ipas_1 = obj_z7.CompressFiles(lsx_out, fnms, inf_name, True, Nothing, "", f_o_fl, prgr, AppSettings.ActiveOptions.IncludedExtensions, AppSettings.ActiveOptions.ExcludedPatterns)
 
         swm.Stop()
 
@@ -328,7 +328,7 @@ Module Crypto
         ' reverse of the parameter order.
         rrr = ArchiveApi.PackFiles(lsx_out, fnms, enmode.PasswordExtra,
                                    enmode.PasswordText, AppSettings.ConvertCmpModeToCmpTool(enmode.CmpMode),
-                                   AppSettings.ActiveOptions.buk, AppSettings.ActiveOptions.bul,
+                                   AppSettings.ActiveOptions.IncludedExtensions, AppSettings.ActiveOptions.ExcludedPatterns,
                                    prgr, prgr1, prgr_bar, prgr_bar2)
 
         swm.Stop()
@@ -527,7 +527,7 @@ Module Crypto
             pbsr = Nothing
         End If
 
-        ipas_1 = obj_z7.czl(fnms, lsx_sh, lsx_1, False, True, pbsr, prgr, f_o_fl)
+        ipas_1 = obj_z7.ExtractArchive(fnms, lsx_sh, lsx_1, False, True, pbsr, prgr, f_o_fl)
 
         swm.Stop()
 

@@ -236,11 +236,11 @@ Public Class DebugLogger
         Dim version As Version
         Dim updated As DateTime
 
-        version = Settings.Common.AppHost.Info.Version
-        updated = IO.File.GetLastWriteTime(Settings.Common.AppHost.Info.AssemblyName & ".exe")
+        version = My.Application.Info.Version
+        updated = IO.File.GetLastWriteTime(My.Application.Info.AssemblyName & ".exe")
 
         AppendLine("凡例：○>正常 ●>注意 ◆>警告 ★★>重大  ")
-        AppendLine(Application.StartupPath & "\" & Settings.Common.AppHost.Info.AssemblyName & ".exe " & " Ver " _
+        AppendLine(Application.StartupPath & "\" & My.Application.Info.AssemblyName & ".exe " & " Ver " _
             & version.Major & ". " & version.Minor & ". " & version.Build & ". " & version.Revision _
             & "   ExeUpdate= " & updated.ToString & "  " & note)
 
@@ -424,7 +424,7 @@ Public Class DebugLogger
         ClearBuilder(LogBuffer)
         ClearBuilder(TraceBuffer)
         LogBuffer.Append("記号     Lap       経過     タイトル    起動日時= " & Date.Now.ToString("yyyy/MM/dd HH:mm:ss") _
-                   & "     Exe作成日時=" & IO.File.GetLastWriteTime(Settings.Common.AppHost.Info.AssemblyName & ".exe").ToString & vbCrLf)
+                   & "     Exe作成日時=" & IO.File.GetLastWriteTime(My.Application.Info.AssemblyName & ".exe").ToString & vbCrLf)
         AppendRule("*", LogBuffer)
         WriteEnvironmentInfo()
         WriteToFile(LogBuffer)

@@ -11,7 +11,7 @@ Public Class DeleteDestinationForm
     Public DeleteResult As Integer = 0                     '０：中止　１：実行
     Private Const c固定_戻り値_中止 As Integer = 0
     Private Const c固定_戻り値_実行 As Integer = 1
-    Public AppName As String = Global.Settings.Common.AppHost.Info.AssemblyName
+    Public AppName As String = My.Application.Info.AssemblyName
 
     Private Const STR_DELETE_VERSION_INFO_RoamingFolder As String = "_FcodeDeleteDestination"     '相手先を削除機能で使う。
 

@@ -42,7 +42,7 @@ Public Class DoublePasswordForm
 
         ' The designer already masks all four boxes with "*", so if this stays False,
         ' CheckedChanged does not fire and the masking stays as it is.
-        Me.ShowMaskCheck.Checked = cfi.ParseFlagOne(AppSettings.ActiveOptions.MaskDisplay.ToString())
+        Me.ShowMaskCheck.Checked = cfi.ParseFlagOne(AppSettings.ActiveOptions.CompressLevel.ToString())
 
 
         Me.PartnerNameBox.Text = ""
@@ -62,11 +62,11 @@ Public Class DoublePasswordForm
         Me.VersionBox.Text = AppStartup.GetSelectedCipherKey()
 
         'ComboBox
-        Call AppStartup.FillCipherOptions(Me.CompressModeCombo, AppSettings.ActiveOptions.CompressMethod)
+        Call AppStartup.FillCipherOptions(Me.CompressModeCombo, AppSettings.ActiveOptions.CompressSelectMode)
         ' Setting SelectedIndex here raises SelectedIndexChanged, which shows or hides the
         ' password 2 fields and the re-entry fields. Until this line runs, their visibility is the
         ' designer default.
-        Me.CompressModeCombo.SelectedIndex = AppStartup.NormalizeCipherIndex(SelectedMode, AppSettings.ActiveOptions.CompressMethod)
+        Me.CompressModeCombo.SelectedIndex = AppStartup.NormalizeCipherIndex(SelectedMode, AppSettings.ActiveOptions.CompressSelectMode)
 
     End Sub
 
@@ -196,7 +196,7 @@ Public Class DoublePasswordForm
             ' In two-password mode with the password shown in plain text, the user can see it, so
             ' it is copied into the re-entry box and focus jumps straight to password 2.
             If AppStartup.GetCipherIndex(Me.CompressModeCombo,
-                                         AppSettings.ActiveOptions.CompressMethod) = 4 And
+                                         AppSettings.ActiveOptions.CompressSelectMode) = 4 And
                 Me.ShowMaskCheck.Checked And
                 Me.ReenterBox.Visible = True Then
 
@@ -242,7 +242,7 @@ Public Class DoublePasswordForm
             ' Same copy as for password 1. Focus then goes back to PasswordBox instead of
             ' submitting.
             If AppStartup.GetCipherIndex(Me.CompressModeCombo,
-                                         AppSettings.ActiveOptions.CompressMethod) = 4 And
+                                         AppSettings.ActiveOptions.CompressSelectMode) = 4 And
                 Me.ShowMaskCheck.Checked And
                 Me.Reenter2Box.Visible = True Then
 
@@ -323,7 +323,7 @@ Public Class DoublePasswordForm
         Password1 = ""
         Password2 = ""
 
-        Select Case AppStartup.GetCipherIndex(Me.CompressModeCombo, AppSettings.ActiveOptions.CompressMethod)
+        Select Case AppStartup.GetCipherIndex(Me.CompressModeCombo, AppSettings.ActiveOptions.CompressSelectMode)
 
             Case 0
                 Password1 = ""
@@ -415,13 +415,13 @@ Public Class DoublePasswordForm
         Else
 
             ' マスク表示
-            AppSettings.ActiveOptions.MaskDisplay = Val(cfi.BoolToOneZeroText(Me.ShowMaskCheck.Checked))
+            AppSettings.ActiveOptions.CompressLevel = Val(cfi.BoolToOneZeroText(Me.ShowMaskCheck.Checked))
 
 
             ' The mode comes from GetCipherIndex, not from the raw SelectedIndex, so callers get
             ' the same numbering that the Select Case above uses.
             Me.SelectedMode = AppStartup.GetCipherIndex(Me.CompressModeCombo,
-                                                          AppSettings.ActiveOptions.CompressMethod)
+                                                          AppSettings.ActiveOptions.CompressSelectMode)
 
 
             Result = SelectedMode
@@ -526,7 +526,7 @@ Public Class DoublePasswordForm
 
     Private Sub CmbCmpressMode_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CompressModeCombo.SelectedIndexChanged
 
-        Select Case AppStartup.GetCipherIndex(Me.CompressModeCombo, AppSettings.ActiveOptions.CompressMethod)
+        Select Case AppStartup.GetCipherIndex(Me.CompressModeCombo, AppSettings.ActiveOptions.CompressSelectMode)
 
             ' Only index 4 and above use a second password.
             Case Is >= 4
@@ -617,7 +617,7 @@ Public Class DoublePasswordForm
         Dim intReturn As Integer
         Dim my_key As AppSettings.CodeEntry = Nothing
 
-        Dim key As String = ArchiveHelper.DefaultProfile.GetPartnerKey(PartnerNameBox.Text.Trim(), VersionBox.Text.Trim())
+        Dim key As String = ArchiveHelper.DefaultProfile.JoinKeyValue(PartnerNameBox.Text.Trim(), VersionBox.Text.Trim())
 
         intReturn = 0
 
@@ -632,7 +632,7 @@ Public Class DoublePasswordForm
 
         ' The version must be digits only. The tooltip suggests a year-and-month value, for
         ' example 1605.
-        If ArchiveHelper.DefaultProfile.IsVersionNumeric(VersionBox.Text.Trim()) = False Then
+        If ArchiveHelper.DefaultProfile.IsNumeric(VersionBox.Text.Trim()) = False Then
 
             MessageBox.Show("Ver(バージョン)に、数字以外が含まれています。" + vbNewLine + vbNewLine +
         "数字のみで構成して下さい。", "",
@@ -643,7 +643,7 @@ Public Class DoublePasswordForm
         intReturn = AppSettings.ApplyCompressMode(my_key,
                                            key,
                                            AppStartup.GetCipherIndex(
-                                           Me.CompressModeCombo, AppSettings.ActiveOptions.CompressMethod),
+                                           Me.CompressModeCombo, AppSettings.ActiveOptions.CompressSelectMode),
                                            strPssWard,
                                            strPssWard2)
 
@@ -675,7 +675,7 @@ Public Class DoublePasswordForm
 
     Private Sub ver_Click(sender As Object, e As EventArgs) Handles CompressMethodButton.Click
 
-        Settings.Common.Forms.Frm圧縮暗号.ShowDialog()
+        My.Forms.EncryptionMethodForm.ShowDialog()
 
     End Sub
 

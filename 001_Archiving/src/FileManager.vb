@@ -265,9 +265,9 @@ Public Class FileManager
             ' revision 3 therefore appears as " 1: 2: 3", followed by the date and time as
             ' yyyyMMdd:HHmmss.
             wTimeStamp = wTimeStamp & "--- " _
-            & Settings.Common.AppHost.Info.AssemblyName & " - " & Str(Settings.Common.AppHost.Info.Version.Major) _
-            & ":" & Str(Settings.Common.AppHost.Info.Version.Minor) _
-            & ":" & Str(Settings.Common.AppHost.Info.Version.Revision) & " --------"
+            & My.Application.Info.AssemblyName & " - " & Str(My.Application.Info.Version.Major) _
+            & ":" & Str(My.Application.Info.Version.Minor) _
+            & ":" & Str(My.Application.Info.Version.Revision) & " --------"
             wTimeStamp = wTimeStamp _
             & Date.Now.ToString("yyyyMMdd") & ":" _
             & Date.Now.ToString("HHmmss") _
@@ -2162,11 +2162,11 @@ Public Class FileManager
 
         ' With pDir blank, the last fallback is returned without checking that it exists. With
         ' pDir set, the fallback must contain that file directly, or "" is returned.
-        LocateFile = Settings.Common.AppHost.Info.DirectoryPath
+        LocateFile = My.Application.Info.DirectoryPath
         If pDir = "" Then
             Exit Function
         End If
-        wCmp = Settings.Common.AppHost.Info.DirectoryPath & "\" & pDir
+        wCmp = My.Application.Info.DirectoryPath & "\" & pDir
         If System.IO.File.Exists(wCmp) Then
             Exit Function
         End If
@@ -3870,7 +3870,7 @@ atFileProtect_check_Err:
     Private Function RegisterInstallInfo(ByVal pWorkFolder As String, Optional ByVal pFlag As String = "") As Int32
 
         If pFlag.Trim = "" Then
-            pFlag = Settings.Common.AppHost.Info.AssemblyName
+            pFlag = My.Application.Info.AssemblyName
         End If
         ' Values go under HKEY_CURRENT_USER, in RegistryRoot plus pFlag, or plus the assembly name
         ' when pFlag is blank.

@@ -410,7 +410,7 @@ Public Class HelpIndex
 
         End If
 
-        Dim DirWork As String = _fileManager.FindDataFolder(Global.Settings.Common.AppHost.Info.AssemblyName, "Miroza") & "\work"
+        Dim DirWork As String = _fileManager.FindDataFolder(My.Application.Info.AssemblyName, "Miroza") & "\work"
         IO.Directory.CreateDirectory(DirWork)
         _tempFile = DirWork & "\_tmpHttpUpDown.txt"
 

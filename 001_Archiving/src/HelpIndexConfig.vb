@@ -34,11 +34,11 @@ Module HelpIndexConfig
         ' file name, Password the extension and NoProxyList the zip name. Loading and saving below
         ' must keep this mapping.
         locV._noUseMessage = strMsg
-        locV.Result = AppSettings.ActiveOptions.HelpSrvNo
-        locV.ProxyAddress = AppSettings.ActiveOptions.HelpURLHost
-        locV.LoginId = AppSettings.ActiveOptions.HelpURLFilNm
-        locV.Password = AppSettings.ActiveOptions.HelpFile_Extnt
-        locV.NoProxyList = AppSettings.ActiveOptions.HelpFile_Zip
+        locV.Result = AppSettings.ActiveOptions.SelectedIndex
+        locV.ProxyAddress = AppSettings.ActiveOptions.LaunchArgs
+        locV.LoginId = AppSettings.ActiveOptions.StartupScript
+        locV.Password = AppSettings.ActiveOptions.ShellMenuText
+        locV.NoProxyList = AppSettings.ActiveOptions.ShellMenuCommand
 
         locV.ShowDialog()
         ' A ResultCode above 0 stores the entered values. -9 stores SrvNo -9 with empty names so
@@ -52,11 +52,11 @@ Module HelpIndexConfig
             HelpFNm_Zip = locV.NoProxyList
 
             '--- 次回、Startのために 
-            AppSettings.ActiveOptions.HelpSrvNo = SrvNo
-            AppSettings.ActiveOptions.HelpURLHost = HelpURLHost
-            AppSettings.ActiveOptions.HelpURLFilNm = HelpURLFilNm
-            AppSettings.ActiveOptions.HelpFile_Extnt = HelpFNm_Ext
-            AppSettings.ActiveOptions.HelpFile_Zip = HelpFNm_Zip
+            AppSettings.ActiveOptions.SelectedIndex = SrvNo
+            AppSettings.ActiveOptions.LaunchArgs = HelpURLHost
+            AppSettings.ActiveOptions.StartupScript = HelpURLFilNm
+            AppSettings.ActiveOptions.ShellMenuText = HelpFNm_Ext
+            AppSettings.ActiveOptions.ShellMenuCommand = HelpFNm_Zip
 
             Call AppSettings.SaveOptions(AppSettings.ActiveOptions)
 
@@ -71,11 +71,11 @@ Module HelpIndexConfig
             HelpFNm_Zip = ""
 
             '--- 次回、Startのために 
-            AppSettings.ActiveOptions.HelpSrvNo = SrvNo
-            AppSettings.ActiveOptions.HelpURLHost = ""
-            AppSettings.ActiveOptions.HelpURLFilNm = ""
-            AppSettings.ActiveOptions.HelpFile_Extnt = ""
-            AppSettings.ActiveOptions.HelpFile_Zip = ""
+            AppSettings.ActiveOptions.SelectedIndex = SrvNo
+            AppSettings.ActiveOptions.LaunchArgs = ""
+            AppSettings.ActiveOptions.StartupScript = ""
+            AppSettings.ActiveOptions.ShellMenuText = ""
+            AppSettings.ActiveOptions.ShellMenuCommand = ""
 
             Call AppSettings.SaveOptions(AppSettings.ActiveOptions)
 

@@ -83,7 +83,7 @@ Partial Public Class HttpFileClient
         ' The stored secret is decoded only when it is not blank. Otherwise PlainSecret is left
         ' unchanged.
         If SecretText.Trim() <> "" Then
-            PlainSecret = TextCodec.Decode(SecretText.Trim(), CodecKey)
+            PlainSecret = TextCipher.DecryptMarked(SecretText.Trim(), CodecKey)
         End If
         Configure(logFolder, workFolder, logFileName, traceOn)
         UserId = Settings.LoginId
@@ -123,7 +123,7 @@ Partial Public Class HttpFileClient
         End If
         ' Decoding happens before Configure, in the same order as the settings constructor.
         If SecretText.Trim() <> "" Then
-            PlainSecret = TextCodec.Decode(SecretText.Trim(), CodecKey)
+            PlainSecret = TextCipher.DecryptMarked(SecretText.Trim(), CodecKey)
         End If
         Configure(logFolder, workFolder, logFileName, traceOn)
         result = Prepare()

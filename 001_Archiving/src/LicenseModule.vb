@@ -810,7 +810,7 @@ Public Module LicenseModule
         Public Function ReadRegistryValue(ByVal keyName As String, ByVal valueName As String, ByVal defaultValue As Object) As Object
             Try
                 Dim LO_readflg As Object
-                Dim LO_KEY As RegistryKey = Registry.CurrentUser.OpenSubKey(keyName)
+                Dim LO_KEY As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyName)
 
                 LO_readflg = LO_KEY.GetValue(valueName)
                 LO_KEY.Close()
@@ -834,7 +834,7 @@ Public Module LicenseModule
             Try
                 '新規作成
                 Dim LO_KEY As RegistryKey = _
-                        Registry.CurrentUser.CreateSubKey(keyName, _
+                        Microsoft.Win32.Registry.CurrentUser.CreateSubKey(keyName, _
                         RegistryKeyPermissionCheck.ReadWriteSubTree)
                 '値の書き込み
                 LO_KEY.SetValue(valueName, value)
@@ -848,7 +848,7 @@ Public Module LicenseModule
 
         Public Sub DeleteRegistryValue(ByVal keyName As String, ByVal valueName As String)
             Dim LO_KEY As RegistryKey = _
-                Registry.CurrentUser.OpenSubKey(keyName, True)
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyName, True)
 
             Try
                 LO_KEY.DeleteValue(valueName, False)

@@ -94,7 +94,7 @@ Partial Public Class ListPickerForm
     ''' 設定の保存名
     ''' </summary>
     ''' <remarks></remarks>
-    Public AssemblyName As String = Settings.Common.AppHost.Info.AssemblyName
+    Public AssemblyName As String = My.Application.Info.AssemblyName
     ''' <summary>
     ''' 一覧選択定数
     ''' </summary>

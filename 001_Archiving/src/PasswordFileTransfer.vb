@@ -166,7 +166,7 @@ Partial Module PasswordFileTransfer
             Else
             End If
             If setOptions.Password.Trim = "" Then
-                setOptions.Password = GenerateRandomPassword(AppSettings.ActiveOptions.PasswordLength, 0)
+                setOptions.Password = GenerateRandomPassword(AppSettings.ActiveOptions.RetryCount, 0)
             End If
             asDir(iCu) = setOptions.FileId
 
@@ -233,12 +233,12 @@ Partial Module PasswordFileTransfer
             setOptions.Operation = 1
         End If
 
-        setOptions.DestEndCode = AppSettings.ActiveOptions.DestEndCode.Trim
+        setOptions.DestEndCode = AppSettings.ActiveOptions.ArchivePath.Trim
         If setOptions.DestEndCode = "" Then
             setOptions.DestEndCode = "999_999"
         End If
 
-        setOptions.SendSerialNumber = AppSettings.ActiveOptions.SerialNumber.Trim
+        setOptions.SendSerialNumber = AppSettings.ActiveOptions.PostProcessCommand.Trim
 
         '作成
         System.IO.Directory.CreateDirectory(AppStartup.PwSetDirectory)
@@ -248,7 +248,7 @@ Partial Module PasswordFileTransfer
         End If
 
         If setOptions.Password.Trim = "" Then
-            setOptions.Password = GenerateRandomPassword(AppSettings.ActiveOptions.PasswordLength, 0)
+            setOptions.Password = GenerateRandomPassword(AppSettings.ActiveOptions.RetryCount, 0)
         Else
         End If
 
@@ -290,12 +290,12 @@ Partial Module PasswordFileTransfer
         dtRange = dtRange.AddDays(setOptions.ValidDays)
         stRange = dtRange.ToString("yyMMdd")
         sWk += "//sys:Range:^|" & TextCipher.EncryptMarked(stRange, "") & vbCrLf
-        sWk += "//sys:URL:^|" & TextCipher.EncryptMarked(AppSettings.ActiveOptions.UrlPart1.Trim & _
-                                       "^|" & AppSettings.ActiveOptions.UrlPart2.Trim & _
-                                       "^|" & AppSettings.ActiveOptions.UrlPart3.Trim & _
-                                       "^|" & AppSettings.ActiveOptions.UrlPart4.Trim & _
-                                       "^|" & AppSettings.ActiveOptions.UrlPart5.Trim & _
-                                       "^|" & AppSettings.ActiveOptions.UrlPart6.Trim, "") & vbCrLf
+        sWk += "//sys:URL:^|" & TextCipher.EncryptMarked(AppSettings.ActiveOptions.ExcludeFilter.Trim & _
+                                       "^|" & AppSettings.ActiveOptions.IncludeFilter.Trim & _
+                                       "^|" & AppSettings.ActiveOptions.TempFolderPath.Trim & _
+                                       "^|" & AppSettings.ActiveOptions.LogFolderPath.Trim & _
+                                       "^|" & AppSettings.ActiveOptions.LogFileName.Trim & _
+                                       "^|" & AppSettings.ActiveOptions.ConfigFileName.Trim, "") & vbCrLf
         'v1.0.2.1 追記
         Dim stDest As String = ""
         For iCu = 0 To destList.Length - 1
@@ -601,13 +601,13 @@ Partial Module PasswordFileTransfer
         stStc += "ID_" & stFile.Trim & "~!"
         stStc += fmVal.ToString & "~!"
         stStc += "Ex_" & LicenseStore.GetSerialNumber(0).Trim() & "~!"
-        stStc += "Ii_" & AppSettings.ActiveOptions.SerialNumber.Trim & "~!"
+        stStc += "Ii_" & AppSettings.ActiveOptions.PostProcessCommand.Trim & "~!"
         stStc += Utils.GetMacAddressList(False) & "~!"
         stStc += SystemInformation.UserDomainName & "~!"
         stStc += SystemInformation.ComputerName & "~!"
         stStc += AppStartup.AuthRank.ToString & "~!"
         stStc += AppStartup.ProductVersion.Trim & "~!"
-        stStc += Global.Settings.Common.OsInfoSource.Info.OSVersion & "~!"
+        stStc += My.Computer.Info.OSVersion & "~!"
         stStc += System.Runtime.InteropServices.RuntimeEnvironment.GetSystemVersion() & "~!"
 
         Dim stDmyW As String
@@ -785,20 +785,20 @@ L0:
         Else
         End If
 
-        If Not (stSrilCompanyID.Trim = AppSettings.ActiveOptions.CompanyId.Trim) Then
-            iRet = RemoteFileSync.SendReport("12", stStc & "【不正】企業コードが違います。Send=" & stSrilCompanyID & "  MyCode=" & AppSettings.ActiveOptions.CompanyId.Trim & "~!", bj000.HelpUrlPart3, bj000.HelpUrlPart1, bj000.HelpUrlPart4, bj000.HelpUrlPart5, bj000.HelpUrlPart6, Nothing)
+        If Not (stSrilCompanyID.Trim = AppSettings.ActiveOptions.PreProcessCommand.Trim) Then
+            iRet = RemoteFileSync.SendReport("12", stStc & "【不正】企業コードが違います。Send=" & stSrilCompanyID & "  MyCode=" & AppSettings.ActiveOptions.PreProcessCommand.Trim & "~!", bj000.HelpUrlPart3, bj000.HelpUrlPart1, bj000.HelpUrlPart4, bj000.HelpUrlPart5, bj000.HelpUrlPart6, Nothing)
 
             MessageBox.Show("企業コードが異なっています。" & vbCrLf & vbCrLf & _
                             "送付= " & stSrilCompanyID & vbCrLf & _
-                            "自分= " & AppSettings.ActiveOptions.CompanyId, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            "自分= " & AppSettings.ActiveOptions.PreProcessCommand, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return -1
         Else
         End If
 
         If fmVal = 0 Then
-            AppSettings.ActiveOptions.PendingDestList = stDst
-            AppSettings.ActiveOptions.PendingRange = sFre
-            AppSettings.ActiveOptions.PendingMakeDate = stMkDt
+            AppSettings.ActiveOptions.SecondaryPath = stDst
+            AppSettings.ActiveOptions.TertiaryPath = sFre
+            AppSettings.ActiveOptions.ExtraPath = stMkDt
             AppSettings.SaveOptions(AppSettings.ActiveOptions)
         End If
 
@@ -858,9 +858,9 @@ L0:
                         DeleteWorkFile(stBakPasspath)
                         AppSettings.IncrementFailCount(attempt, "T43Eaz4Yc")
                         'パスワードだけ残す
-                        AppSettings.ActiveOptions.PendingDestList = stDst
-                        AppSettings.ActiveOptions.PendingRange = sFre
-                        AppSettings.ActiveOptions.PendingMakeDate = stMkDt
+                        AppSettings.ActiveOptions.SecondaryPath = stDst
+                        AppSettings.ActiveOptions.TertiaryPath = sFre
+                        AppSettings.ActiveOptions.ExtraPath = stMkDt
                         AppSettings.SaveOptions(AppSettings.ActiveOptions)
 
                         MessageBox.Show("★ パスワードが間違っているか？" & vbCrLf & _
@@ -937,9 +937,9 @@ L0:
             System.Threading.Thread.Sleep(15000)
             AppSettings.IncrementFailCount(attempt, "T43Eaz4Yc")
 
-            AppSettings.ActiveOptions.PendingDestList = stDst
-            AppSettings.ActiveOptions.PendingRange = sFre
-            AppSettings.ActiveOptions.PendingMakeDate = stMkDt
+            AppSettings.ActiveOptions.SecondaryPath = stDst
+            AppSettings.ActiveOptions.TertiaryPath = sFre
+            AppSettings.ActiveOptions.ExtraPath = stMkDt
             AppSettings.SaveOptions(AppSettings.ActiveOptions)
             Return -1
         Else
@@ -1077,9 +1077,9 @@ L0:
             ArchiveHelper.Normalize(AppSettings.ActiveOptions)
 
 
-            AppSettings.ActiveOptions.PendingDestList = stDst
-            AppSettings.ActiveOptions.PendingRange = sFre
-            AppSettings.ActiveOptions.PendingMakeDate = stMkDt
+            AppSettings.ActiveOptions.SecondaryPath = stDst
+            AppSettings.ActiveOptions.TertiaryPath = sFre
+            AppSettings.ActiveOptions.ExtraPath = stMkDt
             AppSettings.SaveOptions(AppSettings.ActiveOptions)
 
         Else
@@ -1088,9 +1088,9 @@ L0:
 
         DeleteWorkFile(stBakPasspath)
 
-        AppSettings.ActiveOptions.PendingDestList = ""
-        AppSettings.ActiveOptions.PendingRange = ""
-        AppSettings.ActiveOptions.PendingMakeDate = ""
+        AppSettings.ActiveOptions.SecondaryPath = ""
+        AppSettings.ActiveOptions.TertiaryPath = ""
+        AppSettings.ActiveOptions.ExtraPath = ""
         AppSettings.SaveOptions(AppSettings.ActiveOptions)
 
         MessageBox.Show("完了しました。", "", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -11,7 +11,7 @@ Public Class PasswordSettingsForm
 
   ''' <summary>フォームに表示する設定値</summary>
   Public Password As String = ""
-  Public EffectiveDays As Integer = AppSettings.ActiveOptions.paramEffectiveLimitDefault
+  Public EffectiveDays As Integer = AppSettings.ActiveOptions.DisplayColumns
   Public OperationMode As Integer = 1
   Public IndividualSetting As String = ""
   Public HelpUrl As String = ""
@@ -79,19 +79,19 @@ Public Class PasswordSettingsForm
       FileNameTextBox.Text = Factry.NowStampCompact()
       FileCountTextBox.Text = "1"                           'ファイル作成数
       FileCountTextBox.Enabled = False
-      PasswordDigitsComboBox.Text = AppSettings.ActiveOptions.psPasswordDigits.ToString
+      PasswordDigitsComboBox.Text = AppSettings.ActiveOptions.RetryCount.ToString
 
       StatusBarLabel.Text = "相手先= " & dirNamesx
 
       '表示
-      PasswordTextBox.Text = PasswordFileTransfer.GenerateRandomPassword(AppSettings.ActiveOptions.psPasswordDigits, 0) '実行時点での文字数でパスワードを新たに作成し表示
+      PasswordTextBox.Text = PasswordFileTransfer.GenerateRandomPassword(AppSettings.ActiveOptions.RetryCount, 0) '実行時点での文字数でパスワードを新たに作成し表示
 
       '色指定
       Call p_ＡＩ_ctlへ色情報を設定する(AppSettings.HeaderBackColor, _
                                      AppSettings.HeaderForeColor)
 
 
-      keep_Secret = CStr(AppStartup.Registry.mConfig("Fcode", "maintenance", "maintenance", "Releasekey", ""))
+      keep_Secret = CStr(AppStartup.Registry.ReadSetting("Fcode", "maintenance", "maintenance", "Releasekey", ""))
 
       ' The release key group is shown only when the registry value trims to "1". Hidden fields
       ' stay blank, so UserName and ReleaseKey return empty.
@@ -213,7 +213,7 @@ Public Class PasswordSettingsForm
   Private Sub p_gChange設定項目クリア()
 
     Password = ""
-    EffectiveDays = AppSettings.ActiveOptions.paramEffectiveLimitDefault
+    EffectiveDays = AppSettings.ActiveOptions.DisplayColumns
     IndividualSetting = ""
     HelpUrl = ""
     UserName = ""
@@ -225,7 +225,7 @@ Public Class PasswordSettingsForm
 
   Private Sub txtCtl初期化()
     PasswordTextBox.Text = ""
-    EffectiveDateComboBox.Text = AppSettings.ActiveOptions.paramEffectiveLimitDefault.ToString
+    EffectiveDateComboBox.Text = AppSettings.ActiveOptions.DisplayColumns.ToString
     IndividualSettingComboBox.Text = ""
     HelpUrlCheckBox.Checked = False
     HelpUrlTextBox.Text = ""

@@ -178,7 +178,7 @@ Public Class RegistrySettings
             Dim key As RegistryKey
             ' CreateSubKey creates every missing level of the path, so writing never depends on
             ' the key already existing.
-            key = Registry.CurrentUser.CreateSubKey(keyPath, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(keyPath, RegistryKeyPermissionCheck.ReadWriteSubTree)
 
             key.SetValue(valueName, value)
             key.Close()
@@ -384,7 +384,7 @@ Public Class RegistrySettings
             Dim key As RegistryKey
             ' OpenSubKey returns Nothing when the key does not exist. The GetValue call then
             ' raises NullReferenceException, which is turned into defaultValue below.
-            key = Registry.CurrentUser.OpenSubKey(keyPath)
+            key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyPath)
 
             value = key.GetValue(valueName)
 
@@ -546,7 +546,7 @@ Public Class RegistrySettings
         Try
 
             'Key열고
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(keyPath)
+            Dim key As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyPath)
 
             'SubKey 전부가져오기
             names = key.GetSubKeyNames()
@@ -593,7 +593,7 @@ Public Class RegistrySettings
 
         Try
 
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(parentPath, True)
+            Dim key As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(parentPath, True)
             ' DeleteSubKeyTree removes the child and everything below it. All errors are ignored,
             ' including a missing parent, so the call can fail without any sign.
             key.DeleteSubKeyTree(childName)
@@ -614,7 +614,7 @@ Public Class RegistrySettings
             ' The key opened here already includes subKeyName, and subKeyName is then deleted
             ' again as a child of it. So the key removed is "<base>key\sub\sub". Failures are
             ' ignored.
-            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(keyPath, True)
+            Dim key As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyPath, True)
             key.DeleteSubKeyTree(subKeyName)
             key.Close()
         Catch ex As Exception
@@ -641,7 +641,7 @@ Public Class RegistrySettings
                 keyPath = baseKeyPath & keyName & "\" & subKeyName.Trim
 
                 'sub_key 열어서(Reg_key, subkey 세개 모두 입력)
-                key = Registry.CurrentUser.OpenSubKey(keyPath, True)
+                key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyPath, True)
                 'sub_key 삭제
                 key.DeleteSubKeyTree(childName)
                 key.Close()
@@ -652,7 +652,7 @@ Public Class RegistrySettings
                 Dim parentPath As String = baseKeyPath & keyName
 
                 'subkey상위 reg_key열어서
-                Dim parentKey As RegistryKey = Registry.CurrentUser.OpenSubKey(parentPath, True)
+                Dim parentKey As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(parentPath, True)
                 'subkey 삭제
                 parentKey.DeleteSubKeyTree(subKeyName.Trim)
                 parentKey.Close()
@@ -672,7 +672,7 @@ Public Class RegistrySettings
         Try
 
             Dim key As RegistryKey
-            key = Registry.CurrentUser.OpenSubKey(keyPath, True)
+            key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyPath, True)
             ' Passing False means a missing value is not an error. A missing key is still caught
             ' and ignored by the Try.
             key.DeleteValue(valueName, False)
@@ -691,7 +691,7 @@ Public Class RegistrySettings
 
         ' There is no Try in this overload. If the key is missing, OpenSubKey returns Nothing and
         ' the NullReferenceException reaches the caller.
-        Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(keyPath, True)
+        Dim key As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyPath, True)
         key.DeleteValue(valueName, False)
         key.Close()
 

@@ -24,7 +24,7 @@ Friend Class ReleaseKeyForm
     Private Sub ReleaseKeyForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim DispWidth As Integer
         Dim DispHeight As Integer
-        Dim version As System.Version = Settings.Common.AppHost.Info.Version
+        Dim version As System.Version = My.Application.Info.Version
 
         DispWidth = System.Windows.Forms.SystemInformation.WorkingArea.Width
         DispHeight = System.Windows.Forms.SystemInformation.WorkingArea.Height

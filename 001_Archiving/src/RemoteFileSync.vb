@@ -307,7 +307,7 @@ Module RemoteFileSync
         If locCnt < 0 Then
             MessageBox.Show("ダウンロードに失敗しました。" & vbNewLine & vbNewLine & "Status=" & locRturn & vbNewLine &
                             "ErrorCd=" & locerr_message & vbNewLine &
-                            clsCGI.msg, "",
+                            clsCGI.ErrorMessage, "",
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
             loading.Text = ""
             Return locCnt
@@ -364,7 +364,7 @@ Module RemoteFileSync
         If locCnt < 0 Then
             MessageBox.Show("アップロードに失敗しました。" & vbNewLine & vbNewLine & "Status=" & locRturn & vbNewLine &
                             "ErrorCd=" & locerr_message & vbNewLine &
-                            clsCGI.msg, "",
+                            clsCGI.ErrorMessage, "",
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
             loading.Text = ""
             Return locCnt

@@ -91,13 +91,13 @@ Public Class SetPwMaintenanceForm
             End If
         End If
 
-        AppSettings.ActiveOptions.AuthenticateMode = AuthenticateCombo.SelectedIndex.ToString
-        AppSettings.ActiveOptions.CompanyName = CompanyNameBox.Text.Trim
-        AppSettings.ActiveOptions.Password = PasswordBox.Text.Trim
+        AppSettings.ActiveOptions.ExcludeFilter = AuthenticateCombo.SelectedIndex.ToString
+        AppSettings.ActiveOptions.IncludeFilter = CompanyNameBox.Text.Trim
+        AppSettings.ActiveOptions.TempFolderPath = PasswordBox.Text.Trim
 
-        AppSettings.ActiveOptions.UrlBase = UrlBox.Text.Trim
-        AppSettings.ActiveOptions.BasicId = BasicIdBox.Text.Trim
-        AppSettings.ActiveOptions.BasicPw = BasicPwBox.Text.Trim
+        AppSettings.ActiveOptions.LogFolderPath = UrlBox.Text.Trim
+        AppSettings.ActiveOptions.LogFileName = BasicIdBox.Text.Trim
+        AppSettings.ActiveOptions.ConfigFileName = BasicPwBox.Text.Trim
 
         'インターネット認証設定ファイル
         Call AppSettings.SaveOptions(AppSettings.ActiveOptions)
@@ -116,14 +116,14 @@ Public Class SetPwMaintenanceForm
         ' The stored mode is the combo index as text, written by subData_Set. The item order in
         ' the designer is therefore the stored format. A stored number above 2 makes this
         ' assignment throw ArgumentOutOfRangeException.
-        AuthenticateCombo.SelectedIndex = CInt(Val(AppSettings.ActiveOptions.AuthenticateMode))
+        AuthenticateCombo.SelectedIndex = CInt(Val(AppSettings.ActiveOptions.ExcludeFilter))
 
-        CompanyNameBox.Text = AppSettings.ActiveOptions.CompanyName
-        PasswordBox.Text = AppSettings.ActiveOptions.Password
+        CompanyNameBox.Text = AppSettings.ActiveOptions.IncludeFilter
+        PasswordBox.Text = AppSettings.ActiveOptions.TempFolderPath
 
-        UrlBox.Text = AppSettings.ActiveOptions.UrlBase
-        BasicIdBox.Text = AppSettings.ActiveOptions.BasicId
-        BasicPwBox.Text = AppSettings.ActiveOptions.BasicPw
+        UrlBox.Text = AppSettings.ActiveOptions.LogFolderPath
+        BasicIdBox.Text = AppSettings.ActiveOptions.LogFileName
+        BasicPwBox.Text = AppSettings.ActiveOptions.ConfigFileName
 
         StatusBarLabel.Text = ""
 
@@ -219,9 +219,9 @@ Public Class SetPwMaintenanceForm
         ' This reads the saved ActiveOptions, not the text boxes. Edits made here take effect only
         ' after 登録.
         wRtn = RemoteFileSync.EditPermissionFile(AppStartup.WorkDirectory,
-                                                 AppSettings.ActiveOptions.UrlBase,
-                                                 AppSettings.ActiveOptions.BasicId,
-                                                 AppSettings.ActiveOptions.BasicPw,
+                                                 AppSettings.ActiveOptions.LogFolderPath,
+                                                 AppSettings.ActiveOptions.LogFileName,
+                                                 AppSettings.ActiveOptions.ConfigFileName,
                                                  StatusBarLabel)
 
         If wRtn > 0 Then
@@ -233,20 +233,20 @@ Public Class SetPwMaintenanceForm
     Private Sub TSMProxy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ProxyMenu.Click
         Dim wRtn As Integer = 0
 
-        wRtn = HelpIndexConfig.EditHelpIndexSettings(AppSettings.ActiveOptions.ProxyKind,
-                                                     AppSettings.ActiveOptions.ProxyHost,
-                                                     AppSettings.ActiveOptions.ProxyPort,
-                                                     AppSettings.ActiveOptions.ProxyUserId,
-                                                     AppSettings.ActiveOptions.ProxyPassword)
+        wRtn = HelpIndexConfig.EditHelpIndexSettings(AppSettings.ActiveOptions.SelectedIndex,
+                                                     AppSettings.ActiveOptions.LaunchArgs,
+                                                     AppSettings.ActiveOptions.StartupScript,
+                                                     AppSettings.ActiveOptions.ShellMenuText,
+                                                     AppSettings.ActiveOptions.ShellMenuCommand)
 
         ' The proxy is reapplied to the session unless the edit returned -1.
         If wRtn <> -1 Then
 
             Call AppStartup.ActiveSession.Configure("",
-                                                    AppSettings.ActiveOptions.ProxyKind,
-                                                    AppSettings.ActiveOptions.ProxyHost,
-                                                    AppSettings.ActiveOptions.ProxyPort,
-                                                    AppSettings.ActiveOptions.ProxyUserId,
+                                                    AppSettings.ActiveOptions.SelectedIndex,
+                                                    AppSettings.ActiveOptions.LaunchArgs,
+                                                    AppSettings.ActiveOptions.StartupScript,
+                                                    AppSettings.ActiveOptions.ShellMenuText,
                                                     "")
 
         End If
@@ -258,12 +258,12 @@ Public Class SetPwMaintenanceForm
 
         ' Like the IP menu, this uses the saved password, URL and Basic credentials, not unsaved
         ' edits.
-        wRtn = RemoteFileSync.DownloadAndConvertAccessLog(AppSettings.ActiveOptions.Password,
+        wRtn = RemoteFileSync.DownloadAndConvertAccessLog(AppSettings.ActiveOptions.TempFolderPath,
                                                           AppStartup.OutputDirectory,
                                                           AppStartup.WorkDirectory,
-                                                          AppSettings.ActiveOptions.UrlBase,
-                                                          AppSettings.ActiveOptions.BasicId,
-                                                          AppSettings.ActiveOptions.BasicPw,
+                                                          AppSettings.ActiveOptions.LogFolderPath,
+                                                          AppSettings.ActiveOptions.LogFileName,
+                                                          AppSettings.ActiveOptions.ConfigFileName,
                                                           StatusBarLabel)
 
     End Sub

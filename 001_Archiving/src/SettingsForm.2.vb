@@ -19,7 +19,7 @@ Partial Public Class SettingsForm
 
         ' Setting SelectedIndex raises SelectedIndexChanged only when the index actually changes,
         ' and that handler shows or hides the password panels.
-        SecondComboBox.SelectedIndex = AppStartup.NormalizeCipherIndex(entry.CmpMode, AppSettings.ActiveOptions.CipherVariant)
+        SecondComboBox.SelectedIndex = AppStartup.NormalizeCipherIndex(entry.CmpMode, AppSettings.ActiveOptions.CompressSelectMode)
 
         Select Case entry.CmpMode
             Case 0
@@ -68,7 +68,7 @@ Partial Public Class SettingsForm
 
         ' An empty code never matches, so an empty default never checks the boxes. Both names are
         ' normalized before comparing.
-        If entry.EntryCode.Trim <> "" And ArchiveHelper.DefaultProfile.NormalizeName(entry.EntryCode.Trim) = ArchiveHelper.DefaultProfile.NormalizeName(_defaultDestination.EntryCode.Trim) Then
+        If entry.EntryCode.Trim <> "" And ArchiveHelper.DefaultProfile.ExtractKey(entry.EntryCode.Trim) = ArchiveHelper.DefaultProfile.ExtractKey(_defaultDestination.EntryCode.Trim) Then
             OptionThreeCheck.Checked = True
             ' OptionFourCheck is checked only when the default's StatusText is exactly "1".
             If _defaultDestination.StatusText = "1" Then
@@ -83,12 +83,12 @@ Partial Public Class SettingsForm
     End Sub
 
     Private Sub ShowInfoDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InfoButton.Click
-        Settings.Common.Dialogs.InfoForm.ShowDialog()
+        My.Forms.EncryptionMethodForm.ShowDialog()
     End Sub
 
     Private Sub OnMethodSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SecondComboBox.SelectedIndexChanged
         ' SetCompressMode handles modes 0 to 4 and shows an error for any other value.
-        SetCompressMode(AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant))
+        SetCompressMode(AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode))
     End Sub
 
     Private Sub SetCompressMode(ByVal mode As Integer)
@@ -178,7 +178,7 @@ Partial Public Class SettingsForm
             ThirdTextBox.Text = "123456789"
 
             Dim cipherIndex As Integer
-            cipherIndex = AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant)
+            cipherIndex = AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode)
             ' Modes below 4 need only one password, so the entry is saved and the memo written
             ' right away.
             If cipherIndex < 4 Then
@@ -192,7 +192,7 @@ Partial Public Class SettingsForm
                 ' the program that Process.Start opens below.
                 _fileWriter.AppendLogLine(memoPath, "設定名    = " + ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox), True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "パスワ－ド= " + _firstPassword, True, False, "shift_jis")
-                _fileWriter.AppendLogLine(memoPath, "圧縮暗号化= " + AppSettings.ConvertCmpModeToString(AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant)), True, False, "shift_jis")
+                _fileWriter.AppendLogLine(memoPath, "圧縮暗号化= " + AppSettings.ConvertCmpModeToString(AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode)), True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "----------------------------------------" + vbCrLf + _
                                           "【重要】パソコンのハード構成を大きく変更すると、復号出来なくなる可能性があります。" + vbCrLf + _
                                           "        印刷するなりして、大切に保管して下さい。" + vbCrLf + vbCrLf + _
@@ -276,7 +276,7 @@ Partial Public Class SettingsForm
             SixthTextBox.Text = "123456789"
 
             ' Only mode 4 uses two passwords, so only then are both saved and written to the memo.
-            If AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant) = 4 Then
+            If AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode) = 4 Then
                 result = SaveDestination(_firstPassword, _pendingPassword)
 
                 Dim memoPath As String = AppStartup.OutputDirectory + "\Fcode_" + ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox) + ".txt"
@@ -284,7 +284,7 @@ Partial Public Class SettingsForm
                 _fileWriter.AppendLogLine(memoPath, "設定名    = " + ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox), True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "第一パスワ－ド= " + _firstPassword.Trim, True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "第二パスワ－ド= " + _pendingPassword.Trim, True, False, "shift_jis")
-                _fileWriter.AppendLogLine(memoPath, "圧縮暗号化= " + AppSettings.ConvertCmpModeToString(AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant)), True, False, "shift_jis")
+                _fileWriter.AppendLogLine(memoPath, "圧縮暗号化= " + AppSettings.ConvertCmpModeToString(AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode)), True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "----------------------------------------" + vbCrLf + _
                                           "【重要】パソコンのハード構成を大きく変更すると、復号出来なくなる可能性があります。" + vbCrLf + _
                                           "        印刷するなりして、大切に保管して下さい。" + vbCrLf + vbCrLf + _
@@ -390,7 +390,7 @@ Partial Public Class SettingsForm
     Private Sub OnDestinationIdle(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusTimer.Tick
         ' Stopping first makes the timer fire once per start.
         StatusTimer.Stop()
-        FirstComboBox.Text = ArchiveHelper.DefaultProfile.NormalizeName(FirstComboBox.Text)
+        FirstComboBox.Text = ArchiveHelper.DefaultProfile.ExtractKey(FirstComboBox.Text)
     End Sub
 
 
@@ -454,7 +454,7 @@ Partial Public Class SettingsForm
     Private Sub OnApplyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
         Dim result As Integer = 0
         ' Mode 0 saves with empty passwords, so anything pending is dropped.
-        If AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant) = 0 Then '標準設定
+        If AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode) = 0 Then '標準設定
             result = SaveDestination("", "")
         Else
             result = SaveDestination(_firstPassword, _pendingPassword)
@@ -498,7 +498,7 @@ Partial Public Class SettingsForm
         ' be digits only.
         FolderPathBox.Text = FolderPathBox.Text.Trim
         If FolderPathBox.Text.Trim <> "" Then
-            If Not ArchiveHelper.DefaultProfile.IsDigitsOnly(FolderPathBox.Text.Trim) Then
+            If Not ArchiveHelper.DefaultProfile.IsNumeric(FolderPathBox.Text.Trim) Then
                 MessageBox.Show("Ver(バージョン)に、数字以外が含まれています。" + vbCrLf + vbCrLf + _
                                 "数字のみで構成して下さい。", "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return -1
@@ -506,7 +506,7 @@ Partial Public Class SettingsForm
         End If
 
         ' Every password mode needs a first password. Mode 0 and unknown modes skip this check.
-        Select Case AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant)
+        Select Case AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode)
             Case 1 'Zip Pw1
                 If password1.Trim = "" Then
                     MessageBox.Show("パスワード１ が登録されていません。" + vbCrLf + vbCrLf + _
@@ -534,7 +534,7 @@ Partial Public Class SettingsForm
         End Select
 
         ' Only mode 4 also needs a second password.
-        Select Case AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant)
+        Select Case AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode)
             Case 4 'Zip(Pw3,windows)
                 If password2.Trim = "" Then
                     MessageBox.Show("パスワード２ が登録されていません。" + vbCrLf + vbCrLf + _
@@ -547,7 +547,7 @@ Partial Public Class SettingsForm
         If FirstComboBox.Text.Trim = "Zip(PWなし)" Then
             entry.EntryCode = FirstComboBox.Text.Trim
         Else
-            result = AppSettings.ApplyCompressMode(entry, ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox), AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CipherVariant), password1, password2)
+            result = AppSettings.ApplyCompressMode(entry, ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox), AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode), password1, password2)
             If result > 0 Then
                 ' The old code is removed from the options and the options saved before the entry
                 ' itself is saved.
@@ -589,7 +589,7 @@ Partial Public Class SettingsForm
 
         ' The combo is refilled first, and ApplyDestination then puts the saved entry back into
         ' the controls and the default check boxes.
-        AppSettings.FillComboFromSettings(FirstComboBox, AppSettings.ActiveOptions.DestinationList)
+        AppSettings.FillComboFromSettings(FirstComboBox, AppSettings.ActiveOptions.OnlineBackupTargets)
         ApplyDestination(entry)
         RefreshDestinationGrid()
         LastDestination = entry.EntryCode
@@ -631,7 +631,7 @@ Partial Public Class SettingsForm
         ' DeleteResult is read before Dispose, and the screen is refreshed only when something was
         ' deleted.
         If deleteForm.DeleteResult > 0 Then
-            AppSettings.FillComboFromSettings(FirstComboBox, AppSettings.ActiveOptions.DestinationList)
+            AppSettings.FillComboFromSettings(FirstComboBox, AppSettings.ActiveOptions.OnlineBackupTargets)
             ResetFields()
             RefreshDestinationGrid()
             MessageBox.Show("  完了", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -649,7 +649,7 @@ Partial Public Class SettingsForm
     Private Sub RefreshDestinationGrid()
         ' Names are stored joined by "~!", so "A~!B" gives rows A and B. An empty list still gives
         ' one blank row.
-        Dim names() As String = Split(AppSettings.ActiveOptions.DestinationList.Trim, "~!")
+        Dim names() As String = Split(AppSettings.ActiveOptions.OnlineBackupTargets.Trim, "~!")
         Dim entry As AppSettings.CodeEntry
         Dim entryName As String = ""
         Dim nameColumn As System.Windows.Forms.DataGridViewTextBoxColumn
@@ -776,9 +776,9 @@ Partial Public Class SettingsForm
             End If
             list &= Me.MainDataGrid.Item(1, rowIndex).Value.trim
         Next
-        AppSettings.ActiveOptions.DestinationList = list
+        AppSettings.ActiveOptions.OnlineBackupTargets = list
         ' The active destination falls back to the built-in name after the order changes.
-        AppSettings.ActiveOptions.CurrentDestinationName = "標準設定"
+        AppSettings.ActiveOptions.SelectedItem = "標準設定"
         Me.LoadBackupList()
         ' The grid is emptied after saving; RefreshDestinationGrid must run before it can be
         ' edited again.

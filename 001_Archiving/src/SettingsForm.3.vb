@@ -84,7 +84,7 @@ Partial Public Class SettingsForm
 
         If Wsyori1.ValidDays < 1 Then
             ' Falls back to the default saved by SaveBasicSettings.
-            Wsyori1.ValidDays = AppSettings.ActiveOptions.DefaultValidDays
+            Wsyori1.ValidDays = AppSettings.ActiveOptions.DisplayColumns
         End If
 
         Ocount = PasswordFileTransfer.ExportPasswordSets(I処理対象, Wsyori1)
@@ -121,7 +121,7 @@ Partial Public Class SettingsForm
             Return False
         End If
 
-        If AppSettings.ActiveOptions.LoginPassword <> InpLogPw Then
+        If AppSettings.ActiveOptions.NetFolderPath <> InpLogPw Then
             MessageBox.Show("パスワードが違います。", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
             AppSettings.IncrementFailCount(logpw, "Aze3UjB9cW")
             Return False
@@ -179,7 +179,7 @@ Partial Public Class SettingsForm
         _fileWriter.RotateBackupsUnchecked(wstr, 3)
 
         'CPUパス、PWの取得
-        wstr1 = Split(AppSettings.ActiveOptions.EntryList.Trim, "~!")
+        wstr1 = Split(AppSettings.ActiveOptions.OnlineBackupTargets.Trim, "~!")
         rec = New AppSettings.CodeEntry
 
         'ファイルにヘッダーを出力
@@ -217,8 +217,8 @@ Partial Public Class SettingsForm
 
         ' Val reads leading digits and gives 0 for text that is not a number. CInt rounds to even,
         ' so "12abc" gives 12 and "7.5" gives 8.
-        AppSettings.ActiveOptions.DefaultValidDays = CInt(Val(ServerBox.Text.Trim))
-        AppSettings.ActiveOptions.KeepDays = CInt(Val(NoteBox.Text.Trim))
+        AppSettings.ActiveOptions.DisplayColumns = CInt(Val(ServerBox.Text.Trim))
+        AppSettings.ActiveOptions.RetryCount = CInt(Val(NoteBox.Text.Trim))
         AppSettings.SaveOptions(AppSettings.ActiveOptions)
 
         MessageBox.Show("設定完了", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -235,32 +235,32 @@ Partial Public Class SettingsForm
         Dim WsConv As Integer = 0
 
         If SixthCheckBox.Checked = True Then
-            AppSettings.ActiveOptions.ProgressCheck = 1
+            AppSettings.ActiveOptions.ShellMenuFlag = 1
         Else
-            AppSettings.ActiveOptions.ProgressCheck = 0
+            AppSettings.ActiveOptions.ShellMenuFlag = 0
         End If
 
         If OptionOneCheck.Checked = True Then
-            AppSettings.ActiveOptions.OptionOne = 1
+            AppSettings.ActiveOptions.ZipNoPasswordMode = 1
         Else
-            AppSettings.ActiveOptions.OptionOne = 0
+            AppSettings.ActiveOptions.ZipNoPasswordMode = 0
         End If
 
 
         If OptionTwoCheck.Checked = True Then
             ' OptionTwo is stored as 2 or 1, not as 1 or 0 like the flags above.
-            AppSettings.ActiveOptions.OptionTwo = 2
+            AppSettings.ActiveOptions.CompressSelectMode = 2
         Else
-            AppSettings.ActiveOptions.OptionTwo = 1
+            AppSettings.ActiveOptions.CompressSelectMode = 1
         End If
 
         ' BatchProgressForm puts its window at the left edge when this is 1 and at the right edge
         ' otherwise. It is -1 when nothing is selected.
-        AppSettings.ActiveOptions.ProgressPosition = SecurityModeCombo.SelectedIndex
+        AppSettings.ActiveOptions.BatProcessMode = SecurityModeCombo.SelectedIndex
 
-        AppSettings.ActiveOptions.DefaultPartner = DefaultPartnerBox.Text.Trim
-        AppSettings.ActiveOptions.PasswordNoField = TemplateCombo.Text.Trim             ' パスワ－ドNoの項目置き場
-        AppSettings.ActiveOptions.AfterLoadAction = ExportModeCombo.SelectedIndex      ' ロードしたあとのアクション
+        AppSettings.ActiveOptions.HelpUrl = DefaultPartnerBox.Text.Trim
+        AppSettings.ActiveOptions.FileNameChangeRule = TemplateCombo.Text.Trim             ' パスワ－ドNoの項目置き場
+        AppSettings.ActiveOptions.DestVersionType = ExportModeCombo.SelectedIndex      ' ロードしたあとのアクション
 
         ' The combos are read in the same way as in UpdateColorPreview. The first three give
         ' Color1 and the last three give Color2.
@@ -280,16 +280,16 @@ Partial Public Class SettingsForm
         BG = ClampColorValue(BG)
         BB = ClampColorValue(BB)
 
-        AppSettings.ActiveOptions.Color1R = R
-        AppSettings.ActiveOptions.Color1G = G
-        AppSettings.ActiveOptions.Color1B = B
+        AppSettings.ActiveOptions.MenuBarForeRed = R
+        AppSettings.ActiveOptions.MenuBarForeGreen = G
+        AppSettings.ActiveOptions.MenuBarForeBlue = B
 
-        AppSettings.ActiveOptions.Color2R = BR
-        AppSettings.ActiveOptions.Color2G = BG
-        AppSettings.ActiveOptions.Color2B = BB
+        AppSettings.ActiveOptions.MenuBarBackRed = BR
+        AppSettings.ActiveOptions.MenuBarBackGreen = BG
+        AppSettings.ActiveOptions.MenuBarBackBlue = BB
 
-        AppSettings.HeaderBackColor = System.Drawing.Color.FromArgb(AppSettings.ActiveOptions.Color1R, AppSettings.ActiveOptions.Color1G, AppSettings.ActiveOptions.Color1B)
-        AppSettings.HeaderForeColor = System.Drawing.Color.FromArgb(AppSettings.ActiveOptions.Color2R, AppSettings.ActiveOptions.Color2G, AppSettings.ActiveOptions.Color2B)
+        AppSettings.HeaderBackColor = System.Drawing.Color.FromArgb(AppSettings.ActiveOptions.MenuBarForeRed, AppSettings.ActiveOptions.MenuBarForeGreen, AppSettings.ActiveOptions.MenuBarForeBlue)
+        AppSettings.HeaderForeColor = System.Drawing.Color.FromArgb(AppSettings.ActiveOptions.MenuBarBackRed, AppSettings.ActiveOptions.MenuBarBackGreen, AppSettings.ActiveOptions.MenuBarBackBlue)
 
         ' ApplyColorScheme uses its first argument as the foreground. The colour built from Color1
         ' therefore becomes the text colour.
@@ -322,11 +322,11 @@ Partial Public Class SettingsForm
 
         Dim retint As Integer = 0
 
-        retint = HelpIndexConfig.EditHelpIndexSettings(AppSettings.ActiveOptions.HelpIndexMode, AppSettings.ActiveOptions.HelpIndexUrl, AppSettings.ActiveOptions.HelpIndexPath, AppSettings.ActiveOptions.HelpIndexFile, AppSettings.ActiveOptions.HelpIndexExtra)
+        retint = HelpIndexConfig.EditHelpIndexSettings(AppSettings.ActiveOptions.SelectedIndex, AppSettings.ActiveOptions.LaunchArgs, AppSettings.ActiveOptions.StartupScript, AppSettings.ActiveOptions.ShellMenuText, AppSettings.ActiveOptions.ShellMenuCommand)
         ' -1 leaves the session unchanged. Any other result pushes the current help index options
         ' into the session.
         If retint <> -1 Then
-            AppStartup.ActiveSession.Configure("", AppSettings.ActiveOptions.HelpIndexMode, AppSettings.ActiveOptions.HelpIndexUrl, AppSettings.ActiveOptions.HelpIndexPath, AppSettings.ActiveOptions.HelpIndexFile, "")
+            AppStartup.ActiveSession.Configure("", AppSettings.ActiveOptions.SelectedIndex, AppSettings.ActiveOptions.LaunchArgs, AppSettings.ActiveOptions.StartupScript, AppSettings.ActiveOptions.ShellMenuText, "")
 
         End If
 
@@ -338,8 +338,8 @@ Partial Public Class SettingsForm
 
     Private Sub SaveNameSettings(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SaveNameButton.Click
 
-        AppSettings.ActiveOptions.NameSetting1 = SeventhTextBox.Text.Trim
-        AppSettings.ActiveOptions.NameSetting2 = EighthTextBox.Text.Trim
+        AppSettings.ActiveOptions.IncludedExtensions = SeventhTextBox.Text.Trim
+        AppSettings.ActiveOptions.ExcludedPatterns = EighthTextBox.Text.Trim
         AppSettings.SaveOptions(AppSettings.ActiveOptions)
 
         MessageBox.Show("  完了", "", MessageBoxButtons.OK, MessageBoxIcon.Information)

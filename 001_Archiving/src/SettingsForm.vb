@@ -88,22 +88,22 @@ Partial Public Class SettingsForm
         DebugMenuItem.Visible = False
 
         '色設定
-        FirstNameCombo.Text = AppSettings.ActiveOptions.MenuBackRed.ToString
-        SortOrderCombo.Text = AppSettings.ActiveOptions.MenuBackGreen.ToString
-        ThirdComboBox.Text = AppSettings.ActiveOptions.MenuBackBlue.ToString
-        ZipCombo.Text = AppSettings.ActiveOptions.MenuForeRed.ToString
-        MemoCombo.Text = AppSettings.ActiveOptions.MenuForeGreen.ToString
-        PhoneCombo.Text = AppSettings.ActiveOptions.MenuForeBlue.ToString
+        FirstNameCombo.Text = AppSettings.ActiveOptions.MenuBarBackRed.ToString
+        SortOrderCombo.Text = AppSettings.ActiveOptions.MenuBarBackGreen.ToString
+        ThirdComboBox.Text = AppSettings.ActiveOptions.MenuBarBackBlue.ToString
+        ZipCombo.Text = AppSettings.ActiveOptions.MenuBarForeRed.ToString
+        MemoCombo.Text = AppSettings.ActiveOptions.MenuBarForeGreen.ToString
+        PhoneCombo.Text = AppSettings.ActiveOptions.MenuBarForeBlue.ToString
         ApplyColorScheme(AppSettings.HeaderBackColor, AppSettings.HeaderForeColor)
         ' The flag is raised only after all six combos and the header colours are filled, and the
         ' preview is then drawn once.
         _colorsReady = True
         UpdateColorPreview()
 
-        ServerBox.Text = AppSettings.ActiveOptions.PasswordFileRange.ToString
-        NoteBox.Text = AppSettings.ActiveOptions.PasswordFileDigits.ToString
+        ServerBox.Text = AppSettings.ActiveOptions.DisplayColumns.ToString
+        NoteBox.Text = AppSettings.ActiveOptions.RetryCount.ToString
         ThirdCheckBox.Checked = False
-        FifthCheckBox.Checked = DateHelper.ConvertFlag(AppSettings.ActiveOptions.OptionFlagB)
+        FifthCheckBox.Checked = DateHelper.ConvertFlag(AppSettings.ActiveOptions.FlagRecurse)
 
         DefaultPartnerBox.Text = AppSettings.ActiveOptions.HelpUrl
 
@@ -112,7 +112,7 @@ Partial Public Class SettingsForm
         StatusTimer.Stop()
 
         'パスワード
-        If Not AppSettings.ActiveOptions.StartupPassword.Trim = "" And AppStartup.AuthRank >= 3 Then
+        If Not AppSettings.ActiveOptions.NetFolderPath.Trim = "" And AppStartup.AuthRank >= 3 Then
             TwelfthButton.Visible = True
             PasswordClearButton.Visible = True
             PasswordSetButton.Visible = True
@@ -125,13 +125,13 @@ Partial Public Class SettingsForm
         End If
 
         ' This button depends only on whether a startup password is stored, whatever the rank.
-        If Not AppSettings.ActiveOptions.StartupPassword.Trim = "" Then
+        If Not AppSettings.ActiveOptions.NetFolderPath.Trim = "" Then
             FourteenthButton.Visible = True
         Else
             FourteenthButton.Visible = False
         End If
 
-        AppStartup.FillCipherOptions(SecondComboBox, AppSettings.ActiveOptions.CipherMode)
+        AppStartup.FillCipherOptions(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode)
         TwentyFirstLabel.Text = ArchiveApi.GetStatusSummary() & "_T" & (30).ToString()
         opState = ArchiveApi.GetOperationState()
         levelTag = ArchiveApi.GetLevelTag(opState)
@@ -149,18 +149,18 @@ Partial Public Class SettingsForm
         ThirtyEighthLabel.Text = LicenseStore.GetSerialNumber(99)
         ThirtySeventhLabel.Text = LicenseStore.GetSerialNumber(98)
 
-        If AppSettings.ActiveOptions.ExtraFlag = 1 Then
+        If AppSettings.ActiveOptions.ShellMenuFlag = 1 Then
             SixthCheckBox.Checked = True
         Else
             SixthCheckBox.Checked = False
         End If
-        If AppSettings.ActiveOptions.ZipNoPassword = 1 Then
+        If AppSettings.ActiveOptions.ZipNoPasswordMode = 1 Then
             OptionOneCheck.Checked = True
         Else
             OptionOneCheck.Checked = False
         End If
         ' The sense is inverted: OptionTwoCheck is ticked for every CipherMode except 1.
-        If AppSettings.ActiveOptions.CipherMode = 1 Then
+        If AppSettings.ActiveOptions.CompressSelectMode = 1 Then
             OptionTwoCheck.Checked = False
         Else
             OptionTwoCheck.Checked = True
@@ -176,7 +176,7 @@ Partial Public Class SettingsForm
 
         ' SelectedIndex throws ArgumentOutOfRangeException for a stored value below -1 or at or
         ' beyond the item count. The same applies to ExportModeCombo below.
-        SecurityModeCombo.SelectedIndex = AppSettings.ActiveOptions.BatProcessIndex
+        SecurityModeCombo.SelectedIndex = AppSettings.ActiveOptions.BatProcessMode
 
         AutoSaveCheck.Checked = AppSettings.IsInitialized
 
@@ -185,7 +185,7 @@ Partial Public Class SettingsForm
         TemplateCombo.Items.Add("{頭２文字}")
         TemplateCombo.Items.Add("{頭３文字}")
         TemplateCombo.Items.Add("")
-        TemplateCombo.Text = AppSettings.ActiveOptions.FileNameChange
+        TemplateCombo.Text = AppSettings.ActiveOptions.FileNameChangeRule
 
         ExportModeCombo.SelectedIndex = AppSettings.ActiveOptions.DestVersionType
 
@@ -196,8 +196,8 @@ Partial Public Class SettingsForm
             ExtraActionButton.Visible = False
         End If
 
-        SeventhTextBox.Text = AppSettings.ActiveOptions.ExtraText1.Trim
-        EighthTextBox.Text = AppSettings.ActiveOptions.ExtraText2.Trim
+        SeventhTextBox.Text = AppSettings.ActiveOptions.IncludedExtensions.Trim
+        EighthTextBox.Text = AppSettings.ActiveOptions.ExcludedPatterns.Trim
         ThirtyThirdLabel.Text = CStr(AppStartup.SetupState)
         RefreshDestinationGrid()
 
@@ -273,7 +273,7 @@ Partial Public Class SettingsForm
             ' The typed text is trimmed and upper-cased first, so case and surrounding spaces are
             ' ignored.
             If strXWk.Trim.ToUpper = "YOUR_DEBUG_PASSWORD" Then
-                Global.Settings.Common.Dialogs.DebugForm.ShowDialog()
+                My.Forms.TestForm.ShowDialog()
             End If
 
         End If
@@ -317,13 +317,13 @@ Partial Public Class SettingsForm
         Dim PustW As String
         Dim rtn As Integer = 0
 
-        PustW = AppSettings.ActiveOptions.StartupPassword
+        PustW = AppSettings.ActiveOptions.NetFolderPath
         Dim PustHEN As String = ""
         fls = New PasswordSettingsForm2()
 
         '"起動時 パスワード設定"
         fls.Title = "起動時 パスワード設定"
-        fls.CurrentPassword = AppSettings.ActiveOptions.StartupPassword
+        fls.CurrentPassword = AppSettings.ActiveOptions.NetFolderPath
         fls.PasswordMode = 0
         ' The dialog enforces a minimum length of 4 characters.
         fls.MinimumLength = 4
@@ -338,14 +338,14 @@ Partial Public Class SettingsForm
         End If
 
         '同じ値ならば、書き込みなし
-        If Not AppSettings.ActiveOptions.StartupPassword = PustHEN Then
+        If Not AppSettings.ActiveOptions.NetFolderPath = PustHEN Then
 
-            AppSettings.ActiveOptions.StartupPassword = PustHEN
+            AppSettings.ActiveOptions.NetFolderPath = PustHEN
 
             ' Entries are read while Cipher still holds the previous key state, and saved only
             ' after it is reinitialised. An empty EntryList splits into one empty element, so one
             ' blank entry is still loaded and saved.
-            Dim suu As String() = Split(AppSettings.ActiveOptions.EntryList, "~!")
+            Dim suu As String() = Split(AppSettings.ActiveOptions.OnlineBackupTargets, "~!")
             Dim ss(suu.Length - 1) As AppSettings.CodeEntry
             For kk As Integer = 0 To ss.Length - 1
                 AppSettings.LoadEntry(suu(kk), ss(kk))
@@ -356,24 +356,24 @@ Partial Public Class SettingsForm
             ' then rebuilt from the password, ChrW(8), ChrW(11), the machine name and the
             ' decrypted blob.
             If Not PustHEN = "" Then
-                AppSettings.ActiveOptions.PasswordChangedAt = 0
-                Cipher.Initialize(AppSettings.CipherState, AppStartup.BaseKey)
+                AppSettings.ActiveOptions.MaxFileSize = 0
+                Cipher.Initialize(AppSettings.CipherState, AppStartup.MachineKey)
                 flagText = "1"
                 rtn = AppStartup.Registry.WriteSetting("Fcode", "nQ7Kj0", "dQihBeX7dW", "T3RbcdX69", Cipher.Encrypt(AppSettings.CipherState, flagText))
                 '新しきパスワード
                 AppStartup.SessionKey = PustHEN & ChrW(8) & ChrW(11) & AppStartup.MachineName & TextCipher.DecryptMarked(AppSettings.ProtectedBlobA, AppStartup.HashSalt)
                 Cipher.Initialize(AppSettings.CipherState, AppStartup.SessionKey)
             Else
-                Cipher.Initialize(AppSettings.CipherState, AppStartup.BaseKey)
+                Cipher.Initialize(AppSettings.CipherState, AppStartup.MachineKey)
                 flagText = "0"
                 rtn = AppStartup.Registry.WriteSetting("Fcode", "nQ7Kj0", "dQihBeX7dW", "T3RbcdX69", Cipher.Encrypt(AppSettings.CipherState, flagText))
                 If Not PustW = "" Then
-                    AppSettings.ActiveOptions.PasswordChangedAt = DateHelper.ToStamp(DateTime.Now)
-                    flagText = AppSettings.ActiveOptions.PasswordChangedAt.ToString
+                    AppSettings.ActiveOptions.MaxFileSize = DateHelper.ToStamp(DateTime.Now)
+                    flagText = AppSettings.ActiveOptions.MaxFileSize.ToString
                     rtn = AppStartup.Registry.WriteSetting("Fcode", "nQ7Kj0", "dQihBeX7dW", "mT6fbn9Ujkllc", Cipher.Encrypt(AppSettings.CipherState, flagText))
                 End If
                 ' With no password, the session key falls back to BaseKey.
-                AppStartup.SessionKey = AppStartup.BaseKey
+                AppStartup.SessionKey = AppStartup.MachineKey
                 Cipher.Initialize(AppSettings.CipherState, AppStartup.SessionKey)
             End If
 
@@ -394,7 +394,7 @@ Partial Public Class SettingsForm
     Private Sub RefreshSecurityFields()
         Dim txtBox62Text_Trim As String
 
-        If AppSettings.ActiveOptions.StartupPassword.Trim = "" Then
+        If AppSettings.ActiveOptions.NetFolderPath.Trim = "" Then
             FourthTextBox.Text = ""
         Else
             ' A fixed mask is shown instead of the stored password, so its length says nothing
@@ -402,11 +402,11 @@ Partial Public Class SettingsForm
             FourthTextBox.Text = "12345678"
         End If
 
-        FifthTextBox.Text = AppSettings.ActiveOptions.BufferSize.ToString          'バッファ
+        FifthTextBox.Text = AppSettings.ActiveOptions.EncryptMode.ToString          'バッファ
 
         'ローカルドラッグドロップフォルダ
-        SecondTextBox.Text = AppSettings.ActiveOptions.LocalFolder.Trim
-        txtBox62Text_Trim = AppSettings.ActiveOptions.LocalFolder.Trim
+        SecondTextBox.Text = AppSettings.ActiveOptions.CompressFolderPath.Trim
+        txtBox62Text_Trim = AppSettings.ActiveOptions.CompressFolderPath.Trim
         ' Setting Checked raises the CheckedChanged handlers when the value changes, and they
         ' write the hint into FirstLabel. The load routine overwrites FirstLabel afterwards.
         If txtBox62Text_Trim = "" Then
@@ -417,8 +417,8 @@ Partial Public Class SettingsForm
             SecondTextBox.Visible = True
         End If
         'リモートフォルダ
-        FirstTextBox.Text = AppSettings.ActiveOptions.RemoteFolder.Trim
-        txtBox62Text_Trim = AppSettings.ActiveOptions.RemoteFolder.Trim
+        FirstTextBox.Text = AppSettings.ActiveOptions.DeCompressFolderPath.Trim
+        txtBox62Text_Trim = AppSettings.ActiveOptions.DeCompressFolderPath.Trim
         If txtBox62Text_Trim = "" Then
             FirstCheckBox.Checked = False
             FirstTextBox.Visible = False
@@ -463,21 +463,21 @@ Partial Public Class SettingsForm
     Private Sub SaveSettings()
         ' Val reads only the leading number: "12kb" gives 12, "abc" gives 0 and "1.6" gives 2
         ' after CInt. Values beyond the Integer range throw OverflowException.
-        AppSettings.ActiveOptions.BufferSize = CInt(Val(FifthTextBox.Text))
+        AppSettings.ActiveOptions.EncryptMode = CInt(Val(FifthTextBox.Text))
         ' An unticked box stores an empty folder, whatever text is still in the box.
         If Not SecondCheckBox.Checked Then
-            AppSettings.ActiveOptions.LocalFolder = ""
+            AppSettings.ActiveOptions.CompressFolderPath = ""
         Else
-            AppSettings.ActiveOptions.LocalFolder = SecondTextBox.Text.Trim
+            AppSettings.ActiveOptions.CompressFolderPath = SecondTextBox.Text.Trim
         End If
         If Not FirstCheckBox.Checked Then
-            AppSettings.ActiveOptions.RemoteFolder = ""
+            AppSettings.ActiveOptions.DeCompressFolderPath = ""
         Else
-            AppSettings.ActiveOptions.RemoteFolder = FirstTextBox.Text.Trim
+            AppSettings.ActiveOptions.DeCompressFolderPath = FirstTextBox.Text.Trim
         End If
         ' ThirdCheckBox is hidden and unticked at load, so OptionFlagA is saved from that state.
-        AppSettings.ActiveOptions.OptionFlagA = DateHelper.ConvertFlag(ThirdCheckBox.Checked)
-        AppSettings.ActiveOptions.OptionFlagB = DateHelper.ConvertFlag(FifthCheckBox.Checked)
+        AppSettings.ActiveOptions.Reserved = DateHelper.ConvertFlag(ThirdCheckBox.Checked)
+        AppSettings.ActiveOptions.FlagRecurse = DateHelper.ConvertFlag(FifthCheckBox.Checked)
         AppSettings.SaveOptions(AppSettings.ActiveOptions)
         MessageBox.Show("  完了", "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
     End Sub
@@ -488,13 +488,13 @@ Partial Public Class SettingsForm
         ' When CloseAfterSave is 1, an empty entry with CmpMode 0 is applied. Otherwise LastEntry
         ' is restored through the controls and parsed back from them.
         If CloseAfterSave = 1 Then
-            AppSettings.FillComboFromSettings(FirstComboBox, AppSettings.ActiveOptions.EntryList)
+            AppSettings.FillComboFromSettings(FirstComboBox, AppSettings.ActiveOptions.OnlineBackupTargets)
             entry.EntryCode = ""
             entry.CmpMode = 0
             ApplyDestination(entry)
         Else
-            AppSettings.FillComboFromSettings(FirstComboBox, AppSettings.ActiveOptions.EntryList)
-            ArchiveHelper.LoadIntoControls(AppSettings.ActiveOptions.LastEntry, FirstComboBox, FolderPathBox)
+            AppSettings.FillComboFromSettings(FirstComboBox, AppSettings.ActiveOptions.OnlineBackupTargets)
+            ArchiveHelper.LoadIntoControls(AppSettings.ActiveOptions.SelectedItem, FirstComboBox, FolderPathBox)
             Dim entryText As String = ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox)
             AppSettings.LoadEntry(entryText, entry)
             ApplyDestination(entry)
@@ -508,7 +508,7 @@ Partial Public Class SettingsForm
         SixthTextBox.Text = ""
         ' The starting index is passed through NormalizeCipherIndex with the stored CipherMode, so
         ' it matches the list filled by FillCipherOptions.
-        SecondComboBox.SelectedIndex = AppStartup.NormalizeCipherIndex(0, AppSettings.ActiveOptions.CipherMode)
+        SecondComboBox.SelectedIndex = AppStartup.NormalizeCipherIndex(0, AppSettings.ActiveOptions.CompressSelectMode)
         FourthCheckBox.Checked = False
         OptionThreeCheck.Checked = False
         OptionFourCheck.Checked = False

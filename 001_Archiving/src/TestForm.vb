@@ -13,14 +13,14 @@ Public Class TestForm
     End Sub
 
     Private Sub PasswordDoubleButton_Click(sender As System.Object, e As System.EventArgs) Handles PasswordDoubleButton.Click
-        Settings.Common.Dialogs.DoublePassword.PasswordPrompt = "パスワードを入力して下さい。"
-        Settings.Common.Dialogs.DoublePassword.ReenterEnabled = False
-        Settings.Common.Dialogs.DoublePassword.ShowDialog()
+        My.Forms.DoublePasswordForm.PasswordPrompt = "パスワードを入力して下さい。"
+        My.Forms.DoublePasswordForm.ReenterEnabled = False
+        My.Forms.DoublePasswordForm.ShowDialog()
         ' Shows the result code and both entered passwords; they are read only after ShowDialog
         ' returns.
-        Call System.Windows.Forms.MessageBox.Show("rt=" & CStr(Settings.Common.Dialogs.DoublePassword.Result) & vbCrLf & _
-                    "Pw1=" & Settings.Common.Dialogs.DoublePassword.Password1 & vbCrLf & _
-                    "Pw2=" & Settings.Common.Dialogs.DoublePassword.Password2, "", MessageBoxButtons.OK, MessageBoxIcon.None)
+        Call System.Windows.Forms.MessageBox.Show("rt=" & CStr(My.Forms.DoublePasswordForm.Result) & vbCrLf & _
+                    "Pw1=" & My.Forms.DoublePasswordForm.Password1 & vbCrLf & _
+                    "Pw2=" & My.Forms.DoublePasswordForm.Password2, "", MessageBoxButtons.OK, MessageBoxIcon.None)
     End Sub
 
     Private Sub Frm_Test_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
@@ -53,6 +53,6 @@ Public Class TestForm
     End Sub
 
     Private Sub InternetAuthButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InternetAuthButton.Click
-        Call Settings.Common.Dialogs.InternetAuth.ShowDialog()
+        Call My.Forms.SetPwMaintenanceForm.ShowDialog()
     End Sub
 End Class

@@ -47,7 +47,7 @@ Public Class TextEditorForm
     Public Const ResultBack As Integer = 1             ' 戻る
     Public Const ResultRun As Integer = 9              ' 実行
 
-    Public AppName As String = Global.Settings.Common.AppHost.Info.AssemblyName
+    Public AppName As String = My.Application.Info.AssemblyName
     Private position As String = Me.Name
     Public KeySuffix As String = ""
 

@@ -35,7 +35,7 @@ Module ZipInfoViewer
 
         li_alt = cls_z7.GetArchiveSummary(ibx, lsx_hd, lsx_html, Nothing, "")
 
-        Settings.Common.esy.etr.ShowPicker(ls_in_header & lsx_html, Nothing, 0, "", 700, 500)
+        My.Forms.ListPickerForm.ShowPicker(ls_in_header & lsx_html, Nothing, 0, "", 700, 500)
 
 
         ' Returns 1 once the listing has been shown, whatever GetArchiveSummary returned.
