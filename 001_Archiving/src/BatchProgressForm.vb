@@ -30,4 +30,8 @@ Public Class BatchProgressForm
 
     End Sub
 
+    Private Sub CloseButton_Click(sender As System.Object, e As System.EventArgs)
+        Me.Close()
+    End Sub
+
 End Class

@@ -17,4 +17,8 @@ Partial Public Class EncryptionMethodForm
         utilities.CenterForm(Me, 1)
     End Sub
 
+    Private Sub CloseButton_Click(sender As Object, e As EventArgs)
+        Me.Close()
+    End Sub
+
 End Class

@@ -253,6 +253,10 @@ Partial Public Class ListPickerForm
         SendDataGridView(iRowNo)
 
     End Sub
+    Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' SelectionResult stays 0, so ShowPicker reports nothing picked.
+        Me.Close()
+    End Sub
     Private Sub ConfirmButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfirmButton.Click
         Try
             ' With no current cell, such as in an empty grid, the exception is swallowed and the

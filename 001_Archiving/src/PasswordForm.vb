@@ -117,6 +117,13 @@ Partial Public Class PasswordForm
         Me.Close()
     End Sub
 
+    Private Sub ResetButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' 9 or more asks the caller to reset the settings (AppStartup).
+        Result = 9
+
+        Me.Close()
+    End Sub
+
     Private Sub PasswordBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasswordBox.TextChanged
     End Sub
 End Class

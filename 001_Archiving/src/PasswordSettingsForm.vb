@@ -238,6 +238,13 @@ Public Class PasswordSettingsForm
     StatusBarLabel.Text = ""
   End Sub
 
+  Private Sub BtnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Call p_設定項目へ実行値を返する()
+    ' A nonzero ExitCode keeps the returned values when the form closes.
+    ExitCode = 1
+    Me.Close()
+  End Sub
+
   Private Sub btnキャンセル_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
     Call p_gChange設定項目クリア()
     ExitCode = 0

@@ -436,6 +436,11 @@ Partial Public Class PasswordSettingsForm2
     '- - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - - -
 #Region "Ｗフォーム：設定ボタン"
 
+    Private Sub CancelButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+        ResultCode = 0
+        Me.Close()
+    End Sub
+
     '
     ' Ｗフォーム(設定ボタン):クリック
     '

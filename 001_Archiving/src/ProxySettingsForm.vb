@@ -22,7 +22,7 @@ Public Class ProxySettingsForm
 
     Public Sub New()
         InitializeComponent()
-        AddHandler ProxyTestButton.Click, AddressOf ProxyTestButton_Click
+        AddHandler ProxyTestButton.Click, AddressOf ProxyTestMenuItem_Click
     End Sub
 
 

@@ -181,6 +181,37 @@ Public Class SetPwMaintenanceForm
 
     End Sub
 
+    Private Sub BtnSetting_BasicID_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim rnd As New Random
+        Dim GetPw As String = ""
+        Dim wC As PasswordSettingsForm2
+        Dim wRtn As Integer = 0
+
+        GetPw = ""
+
+        wC = New PasswordSettingsForm2
+        wC.Title = "Basic認証 ID 設定"
+        wC.CurrentPassword = ""
+        wC.ShowGeneratorOptions = True
+        wC.DefaultDigits = rnd.Next(6, 12)
+        wC.PasswordMode = 0
+        wC.MinimumLength = 4
+
+        wC.ShowDialog()
+
+        wRtn = wC.ResultCode
+        GetPw = wC.NewPassword
+
+        wC.Dispose()
+
+        If wRtn > 0 Then
+            If GetPw.Length > 0 Then
+                Me.BasicIdBox.Text = GetPw
+            End If
+        End If
+
+    End Sub
+
     Private Sub BtnSetting_BasicPW_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BasicPwButton.Click
         Dim rnd As New Random
         Dim GetPw As String = ""

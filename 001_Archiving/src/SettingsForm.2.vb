@@ -82,7 +82,7 @@ Partial Public Class SettingsForm
         End If
     End Sub
 
-    Private Sub ShowInfoDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InfoButton.Click
+    Private Sub ShowInfoDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DebugMenuItem.Click
         My.Forms.EncryptionMethodForm.ShowDialog()
     End Sub
 
@@ -193,13 +193,7 @@ Partial Public Class SettingsForm
                 _fileWriter.AppendLogLine(memoPath, "設定名    = " + ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox), True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "パスワ－ド= " + _firstPassword, True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "圧縮暗号化= " + AppSettings.ConvertCmpModeToString(AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode)), True, False, "shift_jis")
-                _fileWriter.AppendLogLine(memoPath, "----------------------------------------" + vbCrLf + _
-                                          "【重要】パソコンのハード構成を大きく変更すると、復号出来なくなる可能性があります。" + vbCrLf + _
-                                          "        印刷するなりして、大切に保管して下さい。" + vbCrLf + vbCrLf + _
-                                          "注意）このファイルは、数日後には削除されます。" + vbCrLf + vbCrLf + _
-                                          "相手先、又は、社内に配布する場合は、" + vbCrLf + _
-                                          "パスワ－ド設定ファイルを作成すると便利です。" + vbCrLf + _
-                                          "詳細は、「パスワ－ド設定ファイルの作成と配布」を参照下さい。", True, False, "shift_jis")
+                _fileWriter.AppendLogLine(memoPath, HardwareChangeNotice, True, False, "shift_jis")
                 ' Opens the memo with the program associated with .txt files.
                 System.Diagnostics.Process.Start(memoPath)
                 MessageBox.Show("パスワード設定完了。" + vbCrLf, "", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -285,13 +279,7 @@ Partial Public Class SettingsForm
                 _fileWriter.AppendLogLine(memoPath, "第一パスワ－ド= " + _firstPassword.Trim, True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "第二パスワ－ド= " + _pendingPassword.Trim, True, False, "shift_jis")
                 _fileWriter.AppendLogLine(memoPath, "圧縮暗号化= " + AppSettings.ConvertCmpModeToString(AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode)), True, False, "shift_jis")
-                _fileWriter.AppendLogLine(memoPath, "----------------------------------------" + vbCrLf + _
-                                          "【重要】パソコンのハード構成を大きく変更すると、復号出来なくなる可能性があります。" + vbCrLf + _
-                                          "        印刷するなりして、大切に保管して下さい。" + vbCrLf + vbCrLf + _
-                                          "注意）このファイルは、数日後には削除されます。" + vbCrLf + vbCrLf + _
-                                          "相手先、又は、社内に配布する場合は、" + vbCrLf + _
-                                          "パスワ－ド設定ファイルを作成すると便利です。" + vbCrLf + _
-                                          "詳細は、「パスワ－ド設定ファイルの作成と配布」を参照下さい。", True, False, "shift_jis")
+                _fileWriter.AppendLogLine(memoPath, HardwareChangeNotice, True, False, "shift_jis")
                 System.Diagnostics.Process.Start(memoPath)
                 MessageBox.Show("パスワード設定完了。" + vbCrLf, "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 _firstPassword = ""
@@ -451,7 +439,7 @@ Partial Public Class SettingsForm
         End Select
     End Sub
 
-    Private Sub OnApplyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
+    Private Sub OnApplyClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FourthButton.Click
         Dim result As Integer = 0
         ' Mode 0 saves with empty passwords, so anything pending is dropped.
         If AppStartup.GetCipherIndex(SecondComboBox, AppSettings.ActiveOptions.CompressSelectMode) = 0 Then '標準設定
@@ -597,12 +585,12 @@ Partial Public Class SettingsForm
         Return 1
     End Function
 
-    Private Sub OnRefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
+    Private Sub OnRefreshClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SixthButton.Click
         ResetFields() '更新
     End Sub
 
 
-    Private Sub OnViewGenerationsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewGenerationsButton.Click
+    Private Sub OnViewGenerationsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
         Dim destinationCode As String = ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox)
         Dim resultCode As Integer = 0
         ' The delete form doubles as a read-only generation viewer by hiding its delete controls.
@@ -617,7 +605,7 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub OnDeleteDestinationClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteDestinationButton.Click
+    Private Sub OnDeleteDestinationClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FifthButton.Click
         Dim destinationCode As String = ArchiveHelper.ReadFromControls(FirstComboBox, FolderPathBox)
         Dim resultCode As Integer = 0
         Dim deleteForm As New DeleteDestinationForm
@@ -641,7 +629,7 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub OnGridRefresh(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GridRefreshButton.Click
+    Private Sub OnGridRefresh(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EighthButton.Click
         RefreshDestinationGrid()
     End Sub
 
@@ -707,7 +695,7 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub OnMoveUpClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveUpButton.Click
+    Private Sub OnMoveUpClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EleventhButton.Click
         ' An empty grid has nothing to move.
         If Me.MainDataGrid.RowCount < 1 Then Exit Sub
 
@@ -737,7 +725,7 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub OnMoveDownClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MoveDownButton.Click
+    Private Sub OnMoveDownClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TenthButton.Click
         If Me.MainDataGrid.RowCount < 1 Then Exit Sub
 
         Dim rowIndex As Integer
@@ -765,7 +753,7 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub OnSaveListClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveListButton.Click
+    Private Sub OnSaveListClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NinthButton.Click
         Dim list As String = ""
         If Me.MainDataGrid.RowCount < 1 Then Exit Sub
         ' Rejoins the names from column 1 in grid order with "~!", the same separator
@@ -785,7 +773,7 @@ Partial Public Class SettingsForm
         Me.MainDataGrid.Columns.Clear()
     End Sub
 
-    Private Sub OpenLicenseLink(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LicenseLinkLabel.Click
+    Private Sub OpenLicenseLink(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EighthLabel.Click
         System.Diagnostics.Process.Start("http://dotnetzip.codeplex.com/license")
     End Sub
 
@@ -793,7 +781,7 @@ Partial Public Class SettingsForm
         System.Diagnostics.Process.Start("http://dotnetzip.codeplex.com/license")
     End Sub
 
-    Private Sub CheckLicense(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckLicenseButton.Click
+    Private Sub CheckLicense(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SeventeenthButton.Click
         Dim registered As Boolean = LicenseModule.Register("", "")
     End Sub
 

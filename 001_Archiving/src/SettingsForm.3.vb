@@ -9,7 +9,7 @@ Partial Public Class SettingsForm
     ''' Builds setting files for the ticked partners. The order is: password check, collect the
     ''' ticked rows, check the rank, then export.
     ''' </summary>
-    Private Sub CreateSettingsFile(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CreateSettingsButton.Click
+    Private Sub CreateSettingsFile(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TwelfthButton.Click
 
         Dim I処理対象() As String
         Dim Wsyori1 As PasswordFileTransfer.PasswordSetOptions
@@ -133,7 +133,7 @@ Partial Public Class SettingsForm
 
     End Function
 
-    Private Sub OpenPrimaryFolder(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OpenLogFolderButton.Click
+    Private Sub OpenPrimaryFolder(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PasswordClearButton.Click
 
         If VerifyPassword() = False Then
 
@@ -146,7 +146,7 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub OpenSecondaryFolder(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OpenPwSetFolderButton.Click
+    Private Sub OpenSecondaryFolder(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PasswordSetButton.Click
 
         If VerifyPassword() = False Then
             Exit Sub
@@ -160,7 +160,7 @@ Partial Public Class SettingsForm
     ''' Writes every saved entry to a new text file after a password check. Entries with CmpTool 7
     ''' or higher show only their name and a locked marker.
     ''' </summary>
-    Private Sub ExportSettingsReport(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ExportReportButton.Click
+    Private Sub ExportSettingsReport(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FourteenthButton.Click
 
         Dim wstr As String
         Dim wstr1() As String
@@ -213,7 +213,7 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub SaveBasicSettings(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SaveBasicButton.Click
+    Private Sub SaveBasicSettings(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CloseButton.Click
 
         ' Val reads leading digits and gives 0 for text that is not a number. CInt rounds to even,
         ' so "12abc" gives 12 and "7.5" gives 8.
@@ -229,7 +229,7 @@ Partial Public Class SettingsForm
     ''' Saves the behaviour options and the two colour triples, then applies the colours to the menu
     ''' and the preview labels.
     ''' </summary>
-    Private Sub SaveColorSettings(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SaveColorButton.Click
+    Private Sub SaveColorSettings(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles NineteenthButton.Click
 
         Dim R, G, B, BR, BG, BB As Integer
         Dim WsConv As Integer = 0
@@ -307,7 +307,7 @@ Partial Public Class SettingsForm
         AppSettings.IsInitialized = AutoSaveCheck.Checked
     End Sub
 
-    Private Sub ShowInfoDialog2(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SetPwMaintenanceButton.Click
+    Private Sub ShowInfoDialog2(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ExtraActionButton.Click
 
         Dim frmF As SetPwMaintenanceForm      'フォームを宣言
 
@@ -318,7 +318,7 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub PickDestination(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HelpIndexButton.Click
+    Private Sub PickDestination(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FolderOpenButton.Click
 
         Dim retint As Integer = 0
 
@@ -332,11 +332,11 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub RefreshState(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ResetRegistryButton.Click
+    Private Sub RefreshState(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ResetButton.Click
         AppStartup.ResetRegistryWithConfirm()
     End Sub
 
-    Private Sub SaveNameSettings(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SaveNameButton.Click
+    Private Sub SaveNameSettings(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SixteenthButton.Click
 
         AppSettings.ActiveOptions.IncludedExtensions = SeventhTextBox.Text.Trim
         AppSettings.ActiveOptions.ExcludedPatterns = EighthTextBox.Text.Trim
@@ -346,11 +346,11 @@ Partial Public Class SettingsForm
 
     End Sub
 
-    Private Sub OpenHomePage(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HomePageLink.Click
+    Private Sub OpenHomePage(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SeventhButton.Click
         System.Diagnostics.Process.Start("http://www.toolvendor.example")
     End Sub
 
-    Private Sub OpenSupportPage(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SupportPageLink.Click
+    Private Sub OpenSupportPage(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles EighteenthButton.Click
         System.Diagnostics.Process.Start("http://www.toolvendor.example")
     End Sub
 
@@ -432,7 +432,7 @@ Partial Public Class SettingsForm
         FirstLabel.Text = ""
     End Sub
 
-    Private Sub OpenWebHelp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ColorHelpButton.Click
+    Private Sub OpenWebHelp(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FolderLinkLabel.Click
         FirstLabel.Text = "インターネットヘルプ 表示中。。"
 
         System.Diagnostics.Process.Start("http://www.colorchart.example/webjpcol.html")
@@ -668,7 +668,7 @@ Partial Public Class SettingsForm
         UpdateColorPreview()
     End Sub
 
-    Private Sub OnPlaceholderClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PlaceholderBox.TextChanged
+    Private Sub OnPlaceholderClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
     End Sub
 
 End Class

@@ -213,7 +213,7 @@ Partial Public Class SettingsForm
         ArchiveApi.RefreshEntropy()
 
     End Sub
-    Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitButton.Click
+    Private Sub OnExitClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FirstButton.Click
         Me.Close()
 
     End Sub
@@ -305,7 +305,7 @@ Partial Public Class SettingsForm
     End Sub
 
     'ZIP パスワードダイアログボタン
-    Private Sub OnPasswordClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasswordButton.Click
+    Private Sub OnPasswordClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ThirteenthButton.Click
 
         EditStartupPassword()
 
@@ -434,7 +434,7 @@ Partial Public Class SettingsForm
 
         If SecondCheckBox.Checked Then
             SecondTextBox.Visible = True
-            FirstLabel.Text = "フォルダをドラッグドロップして下さい"
+            FirstLabel.Text = DragDropPrompt
         Else
             SecondTextBox.Visible = False
             FirstLabel.Text = ""
@@ -446,7 +446,7 @@ Partial Public Class SettingsForm
         'リモートフォルダ
         If FirstCheckBox.Checked Then
             FirstTextBox.Visible = True
-            FirstLabel.Text = "フォルダをドラッグドロップして下さい"
+            FirstLabel.Text = DragDropPrompt
         Else
             FirstTextBox.Visible = False
             FirstLabel.Text = ""
@@ -454,7 +454,7 @@ Partial Public Class SettingsForm
     End Sub
 
     '保存
-    Private Sub OnSaveClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+    Private Sub OnSaveClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ThirdButton.Click
 
         SaveSettings()
 

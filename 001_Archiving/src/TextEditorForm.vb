@@ -5,7 +5,7 @@ Public Class TextEditorForm
     Public Sub New()
         ' この呼び出しはデザイナーで必要です。
         InitializeComponent()
-        AddHandler CancelButton.Click, AddressOf CancelButton_Click
+        AddHandler CancelButton.Click, AddressOf CancelMenuItem_Click
     End Sub
 
 #Region " 返り値"
