@@ -14,7 +14,7 @@ mkdir -p "$HOME"
 passed=0; failed=0; status=0
 for dll in tests/*/bin/Release/net48/*.Tests.dll; do
     xml="$SANDBOX/$(basename "$dll").xml"
-    (cd "$(dirname "$dll")" && xvfb-run -a mono --debug "$RUNNER" "$(basename "$dll")" -parallel none -noshadow -xml "$xml")
+    (cd "$(dirname "$dll")" && timeout 1500 xvfb-run -a mono --debug "$RUNNER" "$(basename "$dll")" -parallel none -noshadow -xml "$xml")
     if [ ! -s "$xml" ]; then
         echo "$dll: the runner wrote no results (ended early)"; status=1; continue
     fi

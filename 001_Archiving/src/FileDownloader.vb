@@ -25,7 +25,8 @@ Public Class FileDownloader
 
     Public Sub New()
 
-        Me.pvProxyTargetUrl = "http://www.time-board.example/index.html"
+        ' 接続テストの取得先は、時刻の取得先と同じヘルプの Web サーバー(設定の HelpUrl)
+        Me.pvProxyTargetUrl = AppSettings.ActiveOptions.HelpUrl
 
     End Sub
 

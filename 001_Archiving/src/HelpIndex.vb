@@ -177,6 +177,7 @@ Public Class HelpIndex
         Dim msg As String = ""
 
         Try
+            IO.File.Delete(localFile)   ' 404 でも result は 1 なので、前回の取得ファイルを残さない
             result = _downloader.DownloadViaRequest(url, localFile, downloadMsg, _accessMode, _proxyServer, _proxyPort, _proxyUser, _proxyPassword)
             If result >= 0 Then
                 If HasIndexMarker(localFile) Then
@@ -244,7 +245,7 @@ Public Class HelpIndex
     Private Function HasIndexMarker(ByVal localFile As String) As Boolean
         Dim pos As String
         Dim text As String
-        text = _fileManager.ReadTextSjis(localFile, "shift_jis", Nothing)
+        text = _fileManager.ReadTextSjis(localFile, "shift_jis", "")
         pos = text.IndexOf(IndexMarker)
         If pos < 0 Then
             Return False

@@ -374,16 +374,55 @@ Module RemoteFileSync
     End Function
 
     '-----------------------------------------------------------------------
+    '	機能  :  パスワード設定ファイル取込の結果を送付元の CGI へ報告 (FC01)
+    '	引数  :  part1=認証方式(0=行わない) part3=パスワード part4=URL
+    '  　　  :  part5/part6=Basic ID/PW (送付元のインターネット認証設定)
+    '	返値  :  1=正常終了 (認証を行わない時も 1)
+    '  　　  :  <1=エラー
+    '-----------------------------------------------------------------------
+    Public Function SendReport(ByVal resultCode As String,
+                               ByVal body As String,
+                               ByVal part3 As String,
+                               ByVal part1 As String,
+                               ByVal part4 As String,
+                               ByVal part5 As String,
+                               ByVal part6 As String,
+                               ByRef loading As Label) As Integer
+
+        ' The body is encrypted with the sender's password, as DownloadAndConvertAccessLog
+        ' decrypts the last field of each log line. resultCode goes out as the Funcno header.
+        Dim FRec As New Cipher.CipherState
+        Dim locCgiEnt As ClientBase.ClientSettings
+        Dim clsCGI As HttpFileClient
+        Dim locRecv As String = ""
+        Dim locLevel As Integer = 0
+        Dim locerr_message As String = ""
+
+        If CInt(Val(part1)) < 1 Then Return 1 ' 認証を行わない
+
+        Call Cipher.FormatFTpSet(FRec, part3.Trim)
+        cgiHost = part4.Trim ' ホスト
+        cgiLoginId = part5.Trim ' ID、PW
+        cgiLoginPw = part6.Trim
+
+        Call SetPw_GetCGIEnt(locCgiEnt)
+        clsCGI = New HttpFileClient(locCgiEnt, "", "", "", False)
+        Return clsCGI.SendWithRetry(CgiCmd01, Cipher.EncryptText(FRec, body), locRecv, locLevel, locerr_message,
+                                    0, AppStartup.AuthRank, AppStartup.ProductVersion, resultCode, loading)
+    End Function
+
+    '-----------------------------------------------------------------------
     '	機能  :  Fcode Client 用のCGI パラメータ設定
     '-----------------------------------------------------------------------
     Private Sub SetPw_GetCGIEnt(ByRef locWcgiEnt As ClientBase.ClientSettings)
 
         ' The settings are filled through ByRef so they reach the caller's variable even when
         ' ClientSettings is a structure. No separator is added, so cgiHost must end with "/".
-        locWcgiEnt.CgiUrl = cgiHost & CgiScript
-        locWcgiEnt.ConnectMode = 0
+        ClientBase.InitializeSettings(locWcgiEnt)
+        locWcgiEnt.ServiceUrl = cgiHost & CgiScript
+        locWcgiEnt.ProxyMode = 0
         locWcgiEnt.LoginId = cgiLoginId ' ログインID
-        locWcgiEnt.LoginPw = cgiLoginPw 'ログインPW
+        locWcgiEnt.LoginPassword = cgiLoginPw 'ログインPW
 
         locWcgiEnt.FtpHost = ""
         locWcgiEnt.FtpId = ""
