@@ -1419,6 +1419,31 @@ Partial Public Class CsvGridHelper
         End Try
         Return result
     End Function
+    '-----------------------------------------------------------------------------------------------------
+    '   機能    : "~!" 区切りのチェック条件（列番号~桁数~文字種~パターン）を分解する
+    '   返り値  : Integer   ：読み込んだ条件数
+    '   備考    : ParseColumnRulesCore と同じ形式。4項目でない条件は読み飛ばす
+    '-----------------------------------------------------------------------------------------------------
+    Private Function ParseCellMaskRules(ByVal maskText As String, ByRef rules() As CellMaskRule) As Integer
+        Dim ruleCount As Integer = 0
+        Dim fields() As String
+        Dim entries() As String = Split(maskText, "~!")
+        If maskText.Trim() = "" Then
+            Return 0
+        End If
+        For i = 0 To entries.Length - 1
+            fields = Split(entries(i), "~")
+            If fields.Length = 4 Then
+                ReDim Preserve rules(ruleCount)
+                rules(ruleCount).ColumnIndex = CInt(Val(fields(0)))
+                rules(ruleCount).ExpectedLength = CInt(Val(fields(1)))
+                rules(ruleCount).CheckKind = fields(2).Trim()
+                rules(ruleCount).Pattern = fields(3)
+                ruleCount += 1
+            End If
+        Next
+        Return ruleCount
+    End Function
 #End Region
 
 #Region "列の設定"

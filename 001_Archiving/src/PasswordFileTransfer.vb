@@ -177,13 +177,16 @@ Partial Module PasswordFileTransfer
         Dim stMdFn As String
         Dim p As System.Diagnostics.Process
         stMdFn = System.Windows.Forms.Application.StartupPath & "\Fcode_PasswordSetManual.pdf"
-        p = System.Diagnostics.Process.Start("""" & stMdFn & """")
+        Try     '説明書・フォルダが開けなくても（説明書なし、関連付けなし）、パスワードは表示する
+            p = System.Diagnostics.Process.Start("""" & stMdFn & """")
 
-        If asDir.Length = 1 Then
-            System.Diagnostics.Process.Start("""" & AppStartup.PwSetDirectory & "\" & asDir(0) & """")
-        Else
-            System.Diagnostics.Process.Start("""" & AppStartup.PwSetDirectory & """")
-        End If
+            If asDir.Length = 1 Then
+                System.Diagnostics.Process.Start("""" & AppStartup.PwSetDirectory & "\" & asDir(0) & """")
+            Else
+                System.Diagnostics.Process.Start("""" & AppStartup.PwSetDirectory & """")
+            End If
+        Catch ex As Exception
+        End Try
 
 
         MessageBox.Show("相手先パスワード設定ファイル  作成完了。" & vbCrLf & vbCrLf & _
@@ -349,7 +352,7 @@ Partial Module PasswordFileTransfer
         Dim sIDD As String = Utils.TrimPrefix(setOptions.FileName.Trim, SetFilePrefix)
         If sIDD <> MaintenanceMarker Then
 
-            Dim sTime As String = Utils.FormatDateByLength("21" & sIDD)
+            Dim sTime As String = Utils.FormatDateByLength("20" & sIDD)
             Dim dwTime As DateTime
 
             If System.DateTime.TryParse(sTime, dwTime) Then

@@ -623,6 +623,31 @@ Public Class ZipArchiver
 
     End Function
 
+    '============================================================================
+    '
+    '   説明    :    圧縮ファイルを展開する（状態ラベル付き）
+    '   引数    :
+    '       prm_sZip   :圧縮されたzipファイル
+    '       prm_sDstF  :展開先フォルダ、またはフォルダ＋書庫内のファイル名
+    '       prm_sPass  :パスワード
+    '       cbFlagA/B  :呼び出し元の指定（展開には使わない）
+    '       cErrInf    :エラー情報（Nothing の時はメッセージ表示）
+    '       lblStatus  :状態ラベル（Nothing 可）
+    '       cbEncrypt  :True=AES256 の書庫（CompressFiles の cbEncrypt と同じ）。DotNetZip は
+    '                   エントリ毎の暗号方式（ZipCrypto/AES）を書庫から読むので、同じ展開処理で復号する
+    '   戻り値  :    書庫から出力したファイル数  -1:エラー
+    '
+    '============================================================================
+    Public Function ExtractArchive(ByVal prm_sZip As String, ByVal prm_sDstF As String, ByVal prm_sPass As String, _
+                                   ByVal cbFlagA As Boolean, ByVal cbFlagB As Boolean, ByRef cErrInf As Object, _
+                                   ByRef lblStatus As Label, ByVal cbEncrypt As Boolean) As Integer
+        Dim iCnt As Integer
+        mUtil.SetLabelText("解凍中 F:" & System.IO.Path.GetFileName(prm_sZip), lblStatus)
+        iCnt = ExtractArchive(prm_sZip, prm_sDstF, prm_sPass, cErrInf)
+        mUtil.SetLabelText("", lblStatus)
+        Return iCnt
+    End Function
+
 #End Region
 
 #Region "ファイルエントリー+フォルダエントリーを渡す"
