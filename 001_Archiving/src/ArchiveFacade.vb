@@ -227,7 +227,7 @@ Partial Module ArchiveFacade
         '送り先フォルダ Fcodeフォルダ
         Dim partnerInfo As CodeEntry = Partner     '相手先情報
         ' Decryption uses the partner loaded above, and a result <= 0 is treated as cancel.
-        result = Crypto.Decrypt(partnerInfo, codeFile, saveFolder, Nothing, False)
+        result = Crypto.Decrypt(partnerInfo, codeFile, saveFolder, New Logger With {.LogPath = ""}, False)
         If result <= 0 Then Return 7
         Process.Start("""" & saveFolder & """")     '保存先をフォルダオープン
         Return 1
@@ -272,7 +272,7 @@ Partial Module ArchiveFacade
         Dim archiver As ZipArchiver     '圧縮
         Dim baseName As String = ""       '準備     ZIP
         Dim zipPath As String = ""       'ZIPファイル名
-        Dim encryptLog As Logger = Nothing
+        Dim encryptLog As New Logger With {.LogPath = ""}
         If hasFileHead Then      ' : FileHeadあり 相手先あり  : 未圧縮
             ' Only the first file's name, without its folder, is passed as the output name.
             fileName = IO.Path.GetFileName(request.FeatureList(0))     'enc fileはパス情報なし

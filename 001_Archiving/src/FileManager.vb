@@ -280,9 +280,9 @@ Public Class FileManager
 
     End Sub
 
-    Public Sub WriteTextSjisWithRetry(ByVal pFileName As String, ByVal pMsg As String,
+    Public Function WriteTextSjisWithRetry(ByVal pFileName As String, ByVal pMsg As String,
             Optional ByVal pAppend As Boolean = True,
-            Optional ByVal pEncoding As String = "shift_jis")
+            Optional ByVal pEncoding As String = "shift_jis") As Boolean
 
         Dim wRet As Int32
         Dim wErrMsg As String = ""
@@ -294,15 +294,16 @@ Public Class FileManager
         For wCnt = 0 To 100
             wRet = TryWriteText(pFileName, pMsg, pAppend, wErrMsg, pEncoding)
             If wRet > 0 Then
-                Exit Sub
+                Return True
             Else
                 AppUtilities.Sleep(100)
             End If
         Next
 
         MsgBox(wErrMsg)
+        Return False
 
-    End Sub
+    End Function
 
 
     ' Log記録用

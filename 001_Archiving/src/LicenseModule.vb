@@ -810,7 +810,7 @@ Public Module LicenseModule
         Public Function ReadRegistryValue(ByVal keyName As String, ByVal valueName As String, ByVal defaultValue As Object) As Object
             Try
                 Dim LO_readflg As Object
-                Dim LO_KEY As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyName)
+                Dim LO_KEY As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyName.Split(ChrW(0))(0))     'Windows と同じく NUL 以降のキー名は無視
 
                 LO_readflg = LO_KEY.GetValue(valueName)
                 LO_KEY.Close()
@@ -834,7 +834,7 @@ Public Module LicenseModule
             Try
                 '新規作成
                 Dim LO_KEY As RegistryKey = _
-                        Microsoft.Win32.Registry.CurrentUser.CreateSubKey(keyName, _
+                        Microsoft.Win32.Registry.CurrentUser.CreateSubKey(keyName.Split(ChrW(0))(0), _
                         RegistryKeyPermissionCheck.ReadWriteSubTree)
                 '値の書き込み
                 LO_KEY.SetValue(valueName, value)
@@ -848,7 +848,7 @@ Public Module LicenseModule
 
         Public Sub DeleteRegistryValue(ByVal keyName As String, ByVal valueName As String)
             Dim LO_KEY As RegistryKey = _
-                Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyName, True)
+                Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyName.Split(ChrW(0))(0), True)
 
             Try
                 LO_KEY.DeleteValue(valueName, False)
@@ -877,7 +877,7 @@ Public Module LicenseModule
             Dim int_pre As Integer
             For Li_count = 0 To ByxData.Length - 1
                 int_pre = CInt(ByxData(Li_count)) + ByxTemp + (intCheckSum >> 5) + (intCheckSum >> 3) _
-                        + intCheckSum + key(int_bar)
+                        + intCheckSum + If(key.Length > 0, key(int_bar), 0)
                 While int_pre >= 256
                     int_pre -= 256
                 End While
@@ -923,7 +923,7 @@ Public Module LicenseModule
             Dim int_pre As Integer, li_check_sum2 As Integer
             For Li_count = 0 To ByxData.Length - 1
                 int_pre = CInt(m_DecodeTable(ByxData(Li_count))) - ByxTemp - (intCheckSum >> 5) - (intCheckSum >> 3) _
-                        - intCheckSum - key(int_bar)
+                        - intCheckSum - If(key.Length > 0, key(int_bar), 0)
                 While int_pre < 0
                     int_pre += 256
                 End While
