@@ -111,8 +111,8 @@ Partial Module ArchiveFacade
                         password = Partner.PasswordText.Trim
                     End If
                     '相手先データコピー=Load()   相手先Loadが必要
+                    AppSettings.RemoveOnlineBackup(AppSettings.ActiveOptions)      '相手先コピー開放（相手先一覧の読込を先に）
                     passwords = ArchiveHelper.GetValues(AppSettings.ActiveOptions, Partner.EntryCode)
-                    AppSettings.RemoveOnlineBackup(AppSettings.ActiveOptions)      '相手先コピー開放
                 Else                        'FileHead無し
                     Dim formResult As Int32
                     Dim passwordDialog As PasswordForm = New PasswordForm      'パスワード入力画面のインスタンス生成

@@ -1,0 +1,250 @@
+''' <summary>
+''' The SettingsForm jobs (詳細設定) and the dialogs it opens, run through their own handlers on a clean
+''' store; modal windows are answered by a timer (message boxes: "Yes" when offered, else closed).
+''' </summary>
+Public Class SettingsJobsTests
+
+    Private Const Flags As String = "Fcode"
+
+    ''' <summary>Main's state for SettingsForm; the start-up flag and session key are put back afterwards.</summary>
+    Private Shared Sub WithSettings(body As Action(Of String))
+        Dim session = AppStartup.ActiveSession, sessionKey = AppStartup.SessionKey
+        Try
+            WithProgramState(
+                Sub(dir)
+                    AppStartup.ActiveSession = New HelpIndex("http://127.0.0.1:9/")
+                    AppStartup.AuthRank = 1                 ' the free edition of a fresh install
+                    body(dir)
+                End Sub)
+        Finally
+            AppStartup.Registry.WriteSetting(Flags, "nQ7Kj0", "dQihBeX7dW", "T3RbcdX69", "")
+            AppStartup.ActiveSession = session
+            AppStartup.SessionKey = sessionKey
+        End Try
+    End Sub
+
+    ''' <summary>Runs body while every modal window seen on two ticks is answered: message boxes
+    ''' (text to seen) get "Yes" if offered, else close; other forms go to answer (by name to seen).</summary>
+    Private Shared Sub Answering(seen As List(Of String), answer As Action(Of Form), body As Action)
+        Dim ticks As New Dictionary(Of Form, Integer)
+        Using t As New System.Windows.Forms.Timer With {.Interval = 50}
+            AddHandler t.Tick,
+                Sub()
+                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToList()
+                        ticks(f) = If(ticks.ContainsKey(f), ticks(f), 0) + 1
+                        If ticks(f) <> 2 Then Continue For
+                        Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        If text IsNot Nothing Then
+                            seen.Add(CStr(text.GetValue(f)))
+                            Dim yes = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "Yes")
+                            If yes IsNot Nothing Then yes.PerformClick() Else f.Close()
+                        Else
+                            seen.Add(f.GetType().Name)
+                            answer(f)
+                        End If
+                    Next
+                End Sub
+            t.Start()
+            body()
+        End Using
+    End Sub
+
+    ''' <summary>Calls a private member of the form as its control would.</summary>
+    Private Shared Function Run(form As Object, name As String, ParamArray args() As Object) As Object
+        Dim m = form.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If args.Length = 0 AndAlso m.GetParameters().Length = 2 Then args = {Nothing, EventArgs.Empty}
+        Return m.Invoke(form, args)
+    End Function
+
+    ''' <summary>
+    ''' E1 start-up password set (flag "1", new session key, entries re-saved under it); C2 default partner
+    ''' saved then cleared; C4 list reordered; C5 report only after the start-up password, passwords in
+    ''' it (the closing Process.Start of the .txt fails on Mono); C3 partner deleted through
+    ''' DeleteDestinationForm; D1 refused at rank 1 (nothing written).
+    ''' </summary>
+    <Fact>
+    Public Sub PartnerJobsAndStartupPassword()
+        WithSettings(
+            Sub(dir)
+                Register("花子", "2501", 1, "pw-hanako-1", "")
+                Register("太郎", "2502", 1, "pw-taro-1", "")
+                Dim seen As New List(Of String), typed = "pw-start-1"
+                Dim form As New SettingsForm
+                form.Show()
+                Try
+                    Answering(seen,
+                        Sub(f)
+                            Dim pw2 = TryCast(f, PasswordSettingsForm2), pw = TryCast(f, PasswordForm)
+                            If pw2 IsNot Nothing Then
+                                pw2.NewPasswordBox.Text = "pw-start-1" : pw2.RetypePasswordBox.Text = "pw-start-1"
+                                pw2.BeginInvoke(Sub() pw2.OkButton.PerformClick())
+                            ElseIf pw IsNot Nothing Then
+                                pw.PasswordBox.Text = typed
+                                pw.BeginInvoke(Sub() pw.OkButton.PerformClick())
+                            Else
+                                Dim del = CType(f, DeleteDestinationForm)
+                                del.DeleteModeCombo.SelectedIndex = 0          ' all versions
+                                del.BeginInvoke(Sub() del.DeleteButton.PerformClick())
+                            End If
+                        End Sub,
+                        Sub()
+                            Run(form, "EditStartupPassword")
+                            Assert.Equal("pw-start-1" & ChrW(8) & ChrW(11) & "TESTPC" & TextCipher.DecryptMarked(AppSettings.ProtectedBlobA, AppStartup.HashSalt), AppStartup.SessionKey)
+                            Dim entry As New AppSettings.CodeEntry
+                            AppSettings.LoadEntry("花子'2501", entry)
+                            Assert.Equal("pw-hanako-1", entry.PasswordText)
+                            Dim state As Cipher.CipherState = Nothing
+                            Cipher.SetKey(state, AppStartup.MachineKey)
+                            Assert.Equal("1", Cipher.DecryptText(state, CStr(AppStartup.Registry.ReadSetting(Flags, "nQ7Kj0", "dQihBeX7dW", "T3RbcdX69", "")), False, True))
+
+                            form.MainTabControl.SelectedIndex = 1
+                            form.FirstComboBox.SelectedIndex = form.FirstComboBox.Items.IndexOf("太郎'2502")
+                            form.OptionThreeCheck.Checked = True
+                            Assert.Equal(1, CInt(Run(form, "SaveDestination", "pw-taro-1", "")))
+                            Dim def As New AppSettings.CodeEntry
+                            ArchiveFacade.LoadSettings(def)
+                            Assert.Equal("太郎'2502", def.EntryCode.Trim)
+                            form.OptionThreeCheck.Checked = False
+                            Run(form, "SaveDestination", "pw-taro-1", "")
+                            def = New AppSettings.CodeEntry
+                            ArchiveFacade.LoadSettings(def)
+                            Assert.Equal("", def.EntryCode.Trim)
+
+                            form.MainTabControl.SelectedIndex = 4
+                            Application.DoEvents()
+                            Dim before = Split(AppSettings.ActiveOptions.OnlineBackupTargets.Trim, "~!")
+                            form.MainDataGrid.CurrentCell = form.MainDataGrid.Rows(1).Cells(0)
+                            Run(form, "OnMoveUpClick")
+                            Run(form, "OnSaveListClick")
+                            Assert.Equal({before(1), before(0)}.Concat(before.Skip(2)), Split(AppSettings.ActiveOptions.OnlineBackupTargets, "~!"))
+
+                            Dim report = Function() IO.Directory.GetFiles(AppStartup.OutputDirectory, "Fcode_全設定_*.txt")
+                            typed = "wrong"
+                            Run(form, "ExportSettingsReport")
+                            Assert.Empty(report())
+                            typed = "pw-start-1"
+                            Record.Exception(Sub() Run(form, "ExportSettingsReport"))
+                            Dim text = IO.File.ReadAllText(Assert.Single(report()), System.Text.Encoding.GetEncoding("shift_jis"))
+                            Assert.Contains("パスワ－ド１= pw-hanako-1", text)
+
+                            Dim setFiles = Function() IO.Directory.GetFiles(AppStartup.PwSetDirectory, "*", IO.SearchOption.AllDirectories).Length
+                            Dim count = setFiles()
+                            Run(form, "CreateSettingsFile")
+                            Assert.Equal(count, setFiles())
+
+                            form.MainTabControl.SelectedIndex = 1
+                            form.FirstComboBox.SelectedIndex = form.FirstComboBox.Items.IndexOf("花子'2501")
+                            Run(form, "OnDeleteDestinationClick")
+                        End Sub)
+                Finally
+                    form.Close()
+                End Try
+                Assert.Contains("パスワードが違います。", seen)
+                AppSettings.LoadOptions(AppSettings.ActiveOptions)
+                Assert.DoesNotContain("花子'2501", Split(AppSettings.ActiveOptions.OnlineBackupTargets, "~!"))
+                Assert.Contains("太郎'2502", Split(AppSettings.ActiveOptions.OnlineBackupTargets, "~!"))
+            End Sub)
+    End Sub
+
+    ''' <summary>E2-E5: the save buttons of each tab write what is on screen; LoadOptions reads it back.</summary>
+    <Fact>
+    Public Sub TabSaveButtonsPersistTheirFields()
+        WithSettings(
+            Sub(dir)
+                Dim seen As New List(Of String)
+                Dim form As New SettingsForm
+                form.Show()
+                Try
+                    form.FifthTextBox.Text = "9"
+                    form.SecondCheckBox.Checked = True
+                    form.SecondTextBox.Text = dir
+                    form.ServerBox.Text = "45"
+                    form.NoteBox.Text = "6"
+                    form.SeventhTextBox.Text = "txt;csv"
+                    form.EighthTextBox.Text = "*.tmp"
+                    form.SecurityModeCombo.SelectedIndex = 1 - AppSettings.ActiveOptions.BatProcessMode
+                    Answering(seen, Sub(f) f.Close(),
+                        Sub()
+                            Run(form, "SaveSettings")
+                            Run(form, "SaveBasicSettings")
+                            Run(form, "SaveColorSettings")
+                            Run(form, "SaveNameSettings")
+                        End Sub)
+                Finally
+                    form.Close()
+                End Try
+                Dim o As AppSettings.CompressOptions
+                AppSettings.LoadOptions(o)
+                Assert.Equal({9, 45, 6, form.SecurityModeCombo.SelectedIndex}, {o.EncryptMode, o.DisplayColumns, o.RetryCount, o.BatProcessMode})
+                Assert.Equal({dir, "txt;csv", "*.tmp"}, {o.CompressFolderPath, o.IncludedExtensions, o.ExcludedPatterns})
+                Assert.Equal(4, seen.Count)
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' B8: DoublePasswordForm with 相手先登録 ticked registers the typed partner; B9: a zip's entries are
+    ''' listed in ListPickerForm, a non-zip is refused; E9: a release key is refused (placeholder tables).
+    ''' </summary>
+    <Fact>
+    Public Sub AdHocPartnerZipListingAndRefusedKey()
+        WithSettings(
+            Sub(dir)
+                Dim dp As New DoublePasswordForm
+                dp.Show()
+                Try
+                    dp.CompressModeCombo.SelectedIndex = 1                ' Zip (PW付)
+                    dp.PasswordBox.Text = "pw-jiro-123" : dp.ReenterBox.Text = "pw-jiro-123"
+                    dp.RegisterCheck.Checked = True
+                    dp.PartnerNameBox.Text = "次郎" : dp.VersionBox.Text = "2503"
+                    dp.OkButton.PerformClick()
+                Finally
+                    If Not dp.IsDisposed Then dp.Close()
+                End Try
+                Dim entry As New AppSettings.CodeEntry
+                AppSettings.LoadEntry("次郎'2503", entry)
+                Assert.Equal({"pw-jiro-123", "1"}, {entry.PasswordText, entry.CmpMode.ToString})
+
+                Dim zip = dir & "/list.zip", rows As New List(Of String), seen As New List(Of String)
+                Using z As New Ionic.Zip.ZipFile(System.Text.Encoding.GetEncoding("shift_jis"))      ' as ZipArchiver writes names
+                    z.AddEntry("報告.txt", "本文")
+                    z.AddEntry("b.bin", New Byte(999) {})
+                    z.Save(zip)
+                End Using
+                Answering(seen,
+                    Sub(f)
+                        Dim picker = CType(f, ListPickerForm)
+                        For r = 0 To picker.ResultGrid.RowCount - 1
+                            rows.Add(CStr(picker.ResultGrid.Item(0, r).Value))
+                        Next
+                        picker.Close()
+                    End Sub,
+                    Sub()
+                        Assert.Equal(1, ZipInfoViewer.ShowZipInfo(zip))
+                        Assert.Equal(-1, ZipInfoViewer.ShowZipInfo(dir & "/list.txt"))
+                    End Sub)
+                Assert.Contains("報告.txt", rows)
+                Assert.Contains("b.bin", rows)
+
+                LicenseModule.Initialize("Fcode", "", "")
+                Dim status = LicenseModule.GetStatusCode()
+                Dim form As New SettingsForm
+                form.Show()
+                Try
+                    Answering(seen,
+                        Sub(f)
+                            Dim k = CType(f, ReleaseKeyForm)
+                            k.NameBox.Text = "Taro"
+                            k.ReleaseKeyBox1.Text = "ABCD" : k.ReleaseKeyBox2.Text = "EFGH"
+                            k.ReleaseKeyBox3.Text = "IJKL" : k.ReleaseKeyBox4.Text = "MNOP"
+                            k.BeginInvoke(Sub() k.RegisterButton.PerformClick())
+                        End Sub,
+                        Sub() Run(form, "CheckLicense"))
+                Finally
+                    form.Close()
+                End Try
+                Assert.Contains(seen, Function(s) s.Contains("Taro") AndAlso s.Contains("ABCD"))
+                Assert.Equal(status, LicenseModule.GetStatusCode())
+            End Sub)
+    End Sub
+
+End Class
