@@ -111,7 +111,7 @@ Partial Module ArchiveFacade
                         password = Partner.PasswordText.Trim
                     End If
                     '相手先データコピー=Load()   相手先Loadが必要
-                    AppSettings.RemoveOnlineBackup(AppSettings.ActiveOptions)      '相手先コピー開放（相手先一覧の読込を先に）
+                    AppSettings.RemoveOnlineBackup(AppSettings.ActiveOptions)      '相手先コピー開放
                     passwords = ArchiveHelper.GetValues(AppSettings.ActiveOptions, Partner.EntryCode)
                 Else                        'FileHead無し
                     Dim formResult As Int32

@@ -97,7 +97,7 @@ Partial Public Class SettingsForm
     ''' Returns True only when the typed password matches the stored login password. A wrong entry
     ''' adds to the fail count and a match resets it.
     ''' </summary>
-    Private Function VerifyPassword() As Boolean
+    Friend Shared Function VerifyPassword() As Boolean
 
         Dim logpw As AppSettings.AttemptRecord = Nothing
         Dim InpLogPw As String = ""

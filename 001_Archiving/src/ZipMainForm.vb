@@ -160,7 +160,7 @@ Public Class ZipMainForm
             MessageBox.Show("相手先を選択して下さい。", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
-        If VerifyLoginPassword() = False OrElse AppStartup.AuthRank < 2 Then Exit Sub
+        If SettingsForm.VerifyPassword() = False OrElse AppStartup.AuthRank < 2 Then Exit Sub
 
         Dim setDialog As New PasswordSettingsForm With {.PartnerNames = names}
         setDialog.ShowDialog()
@@ -180,27 +180,6 @@ Public Class ZipMainForm
         End If
         setDialog.Dispose()
     End Sub
-
-    ''' <summary>SettingsForm.VerifyPassword と同じ確認（30 分のロック付き）</summary>
-    Private Function VerifyLoginPassword() As Boolean
-        Dim record As AppSettings.AttemptRecord = Nothing
-        If Not AppSettings.CanRetryPassword(record, "Aze3UjB9cW", 30) Then Return False
-
-        Dim passwordDialog As New PasswordForm With {.Message = "起動時、パスワードを入力"}
-        passwordDialog.ShowDialog()
-        Dim ok As Boolean = passwordDialog.Result > 0
-        Dim password As String = passwordDialog.Password.Trim
-        passwordDialog.Dispose()
-        If Not ok Then Return False
-
-        If AppSettings.ActiveOptions.NetFolderPath <> password Then
-            MessageBox.Show("パスワードが違います。", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            AppSettings.IncrementFailCount(record, "Aze3UjB9cW")
-            Return False
-        End If
-        AppSettings.ResetAttemptState(record, "Aze3UjB9cW")
-        Return True
-    End Function
 
     Private Sub HelpMenu_Click(ByVal sender As Object, ByVal e As EventArgs) Handles IndexMenuItem.Click, KantanMenuItem.Click, QaMenuItem.Click, HistoryMenuItem.Click
         Dim key As String = AppStartup.IndexName
