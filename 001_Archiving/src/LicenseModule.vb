@@ -525,6 +525,7 @@ Public Module LicenseModule
             Dim LS_kakikae_key As String
             Dim LS_check_str As String = ""
             LS_kakikae_key = ""
+            If m_PrimaryKey.Length = 0 Then Return False       '鍵(表)が空の間はどの解除キーも受け付けない
             If keyCode.Trim = "" Then
                 keyCode = m_KeyCode
             End If

@@ -183,7 +183,8 @@ Public Class SettingsJobsTests
 
     ''' <summary>
     ''' B8: DoublePasswordForm with 相手先登録 ticked registers the typed partner; B9: a zip's entries are
-    ''' listed in ListPickerForm, a non-zip is refused; E9: a release key is refused (placeholder tables).
+    ''' listed in ListPickerForm, a non-zip is refused; E9: a release key is refused, even the one
+    ''' that the blank placeholder tables would make for every name.
     ''' </summary>
     <Fact>
     Public Sub AdHocPartnerZipListingAndRefusedKey()
@@ -234,15 +235,15 @@ Public Class SettingsJobsTests
                         Sub(f)
                             Dim k = CType(f, ReleaseKeyForm)
                             k.NameBox.Text = "Taro"
-                            k.ReleaseKeyBox1.Text = "ABCD" : k.ReleaseKeyBox2.Text = "EFGH"
-                            k.ReleaseKeyBox3.Text = "IJKL" : k.ReleaseKeyBox4.Text = "MNOP"
+                            k.ReleaseKeyBox1.Text = "AAAA" : k.ReleaseKeyBox2.Text = "AAAA"
+                            k.ReleaseKeyBox3.Text = "AAAA" : k.ReleaseKeyBox4.Text = "AAAA"
                             k.BeginInvoke(Sub() k.RegisterButton.PerformClick())
                         End Sub,
                         Sub() Run(form, "CheckLicense"))
                 Finally
                     form.Close()
                 End Try
-                Assert.Contains(seen, Function(s) s.Contains("Taro") AndAlso s.Contains("ABCD"))
+                Assert.Contains(seen, Function(s) s.Contains("Taro") AndAlso s.Contains("AAAA"))
                 Assert.Equal(status, LicenseModule.GetStatusCode())
             End Sub)
     End Sub
