@@ -4,7 +4,7 @@ Partial Module AppStartup
     Private Const CommandLineNoFiles = -31      ' 対象ファイルなし、/L の件数超過
     Private Const CommandLineNoPartner = -32    ' 相手先未登録、/P /S の指定なし
     Private Const CommandLineBadMode = -33      ' /C の方式が 0～4 以外
-    Private Const CommandLineFailed = -34       ' 暗号化、復号に失敗（拡張子違いを含む）
+    Private Const CommandLineFailed = -34       ' 暗号化、復号に失敗（拡張子違い、起動時パスワードの Cancel・間違いを含む）
 
     ''' <summary>
     ''' コマンドラインモード。/E (LicenseVersion=1) は FeatureList のファイルを１つに暗号化し、
@@ -33,6 +33,11 @@ Partial Module AppStartup
 
         AppSettings.ResetEntry(entry)
         If options.LicenseName.Trim <> "" Then
+            ' 起動時パスワード有りの時は、ファイル起動と同じく尋ねて、セッションキーで設定を読み直す
+            If ArchiveFacade.IsActionKeyEnabled() Then
+                If ArchiveFacade.DecodeActionKey(options.LicenseName.Trim, entry) = 0 Then Return CommandLineFailed
+                AppSettings.RemoveOnlineBackup(AppSettings.ActiveOptions)
+            End If
             ' 相手先の最新の世代（復号は Crypto が全世代を試す）
             records = ArchiveHelper.ParseRecords(AppSettings.ActiveOptions, options.LicenseName.Trim)
             If records.Length = 0 Then Return CommandLineNoPartner

@@ -5,7 +5,7 @@ Partial Module ArchiveFacade
     ''' セッションキーで AppSettings.CipherState を組み直して相手先を読む。
     ''' 戻り値 0 = Cancel・失敗、1 = 成功
     ''' </summary>
-    Private Function DecodeActionKey(ByVal entryCode As String, ByRef partner As AppSettings.CodeEntry) As Integer
+    Friend Function DecodeActionKey(ByVal entryCode As String, ByRef partner As AppSettings.CodeEntry) As Integer
         Const lockoutSeconds As Integer = 180     'AppStartup.LockoutSeconds と同じ
         Dim passwordDialog As PasswordForm
         Dim password As String

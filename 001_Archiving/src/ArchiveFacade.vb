@@ -313,7 +313,7 @@ Partial Module ArchiveFacade
         Return iPosZip
     End Function
 
-    Private Function IsActionKeyEnabled() As Boolean
+    Friend Function IsActionKeyEnabled() As Boolean
         EnsureCipher()       '公開Key Decord Object 生成
         Dim decoded As String
         ' The feature counts as on only when the value decodes to exactly "1" after trimming.

@@ -1,6 +1,6 @@
 Public Class CommandLineTests
 
-    Private Shared Function Options(mode As Integer, partner As String, files As String(), outFolder As String) As AppSettings.ExtraOptions
+    Friend Shared Function Options(mode As Integer, partner As String, files As String(), outFolder As String) As AppSettings.ExtraOptions
         ' The values ParseCommandLine gives for "/E|/D /P<partner> /1<outFolder> /2memo files..."
         Return New AppSettings.ExtraOptions With {.LicenseVersion = mode, .LicenseName = partner, .LicenseOwner = "", .LicenseKey = "",
             .LicenseFlags = 3, .ProductName = outFolder, .ProductEdition = "memo", .FeatureList = files, .MaxUsers = 20, .Comment = ""}
@@ -22,12 +22,11 @@ Public Class CommandLineTests
             End Sub)
     End Sub
 
-    ''' <summary>An unknown partner, no partner or password, or no files give a negative exit code and no output.</summary>
+    ''' <summary>No partner or password, or no files give a negative exit code and no output (an unknown partner: StartupJobsTests).</summary>
     <Fact>
-    Public Sub UnknownPartnerOrNoFilesFail()
+    Public Sub NoPartnerOrNoFilesFail()
         WithPartner("Hanako'2402", 2, "pw-secret-2",
             Sub(dir)
-                Assert.True(AppStartup.RunCommandLineMode(Options(1, "Nobody", {dir & "/doc.txt"}, dir & "/enc")) < 0)
                 Assert.True(AppStartup.RunCommandLineMode(Options(1, "", {dir & "/doc.txt"}, dir & "/enc")) < 0)
                 Assert.True(AppStartup.RunCommandLineMode(Options(2, "Hanako", Nothing, dir & "/enc")) < 0)
                 Assert.False(IO.Directory.Exists(dir & "/enc"))

@@ -84,6 +84,7 @@ Friend Module EngineTestSupport
         Try
             TextCipher.LoadTables()
             UseMachine("TESTPC")
+            GetType(ArchiveFacade).GetField("keyState", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)   ' keyed from this machine at first use, as after a start
             AppSettings.PendingMessage = TextCipher.DecryptMarked(AppSettings.ProtectedBlobC, AppStartup.HashSalt)
             AppStartup.DataDirectory = dir & "\data"
             AppStartup.WorkRootDirectory = dir & "\root\"

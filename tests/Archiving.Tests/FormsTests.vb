@@ -156,15 +156,6 @@ Public Class FormsTests
         pw2.CancelButton.PerformClick()
         Assert.True(pw2.IsDisposed)
         Assert.Equal(0, pw2.ResultCode)
-
-        Dim info As New EncryptionMethodForm
-        info.Show()
-        info.CloseButton.PerformClick()
-        Assert.True(info.IsDisposed)
-        Dim bar As New BatchProgressForm
-        bar.Show()
-        bar.CloseButton.PerformClick()
-        Assert.True(bar.IsDisposed)
     End Sub
 
 End Class

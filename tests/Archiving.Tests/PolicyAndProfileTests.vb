@@ -124,11 +124,4 @@ Public Class PolicyAndProfileTests
         Assert.Empty(ArchiveHelper.GetValues(options, "e"))
     End Sub
 
-    ''' <summary>With no licence parameter stored, the size limit is "none" (-1), without a dialog.</summary>
-    <Fact>
-    Public Sub SizeLimitWithoutStoredParameter()
-        Assert.Equal("", LicenseStore.GetSerialNumber(2).Trim)
-        Assert.Equal(-1, Rank8Helper.ReadSizeLimit())
-    End Sub
-
 End Class

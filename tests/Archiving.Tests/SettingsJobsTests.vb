@@ -6,20 +6,22 @@ Public Class SettingsJobsTests
 
     Private Const Flags As String = "Fcode"
 
-    ''' <summary>Main's state for SettingsForm; the start-up flag and session key are put back afterwards.</summary>
+    ''' <summary>Main's state for SettingsForm; the start-up flag, session key and log are put back afterwards.</summary>
     Private Shared Sub WithSettings(body As Action(Of String))
-        Dim session = AppStartup.ActiveSession, sessionKey = AppStartup.SessionKey
+        Dim session = AppStartup.ActiveSession, sessionKey = AppStartup.SessionKey, log = AppStartup.Log
         Try
             WithProgramState(
                 Sub(dir)
                     AppStartup.ActiveSession = New HelpIndex("http://127.0.0.1:9/")
                     AppStartup.AuthRank = 1                 ' the free edition of a fresh install
+                    AppStartup.Log = New DebugLogger(dir & "/Log.txt")
                     body(dir)
                 End Sub)
         Finally
             AppStartup.Registry.WriteSetting(Flags, "nQ7Kj0", "dQihBeX7dW", "T3RbcdX69", "")
             AppStartup.ActiveSession = session
             AppStartup.SessionKey = sessionKey
+            AppStartup.Log = log
         End Try
     End Sub
 
@@ -143,6 +145,47 @@ Public Class SettingsJobsTests
                 AppSettings.LoadOptions(AppSettings.ActiveOptions)
                 Assert.DoesNotContain("花子'2501", Split(AppSettings.ActiveOptions.OnlineBackupTargets, "~!"))
                 Assert.Contains("太郎'2502", Split(AppSettings.ActiveOptions.OnlineBackupTargets, "~!"))
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' F1 with a start-up password set: /E /P asks it as a file start does; the right one writes the
+    ''' partner's zip, three wrong ones give a failure code and write nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub CommandLinePartnerAsksTheStartupPassword()
+        WithSettings(
+            Sub(dir)
+                Register("花子", "2501", 2, "pw-hanako-1", "")
+                IO.File.WriteAllText(dir & "/doc.txt", "秘密の内容")
+                Dim seen As New List(Of String), typed = "pw-start-1"
+                Dim form As New SettingsForm
+                form.Show()
+                Try
+                    Answering(seen,
+                        Sub(f)
+                            Dim pw2 = TryCast(f, PasswordSettingsForm2), pw = TryCast(f, PasswordForm)
+                            If pw2 IsNot Nothing Then
+                                pw2.NewPasswordBox.Text = "pw-start-1" : pw2.RetypePasswordBox.Text = "pw-start-1"
+                                pw2.BeginInvoke(Sub() pw2.OkButton.PerformClick())
+                            Else
+                                pw.PasswordBox.Text = typed
+                                pw.BeginInvoke(Sub() pw.OkButton.PerformClick())
+                            End If
+                        End Sub,
+                        Sub()
+                            Run(form, "EditStartupPassword")
+                            Cipher.SetKey(AppSettings.CipherState, AppStartup.MachineKey)       ' as Main keys it
+                            Assert.Equal(1, AppStartup.RunCommandLineMode(CommandLineTests.Options(1, "花子", {dir & "/doc.txt"}, dir & "/enc")))
+                            typed = "wrong"
+                            Assert.True(AppStartup.RunCommandLineMode(CommandLineTests.Options(1, "花子", {dir & "/doc.txt"}, dir & "/bad")) < 0)
+                        End Sub)
+                Finally
+                    form.Close()
+                End Try
+                Assert.Equal(1, AppStartup.CheckArchiveType(dir & "/enc/doc.Zip"))
+                Assert.Equal(2, seen.Where(Function(s) s.StartsWith("パスワードが違います。")).Count())
+                Assert.False(IO.Directory.Exists(dir & "/bad"))
             End Sub)
     End Sub
 
