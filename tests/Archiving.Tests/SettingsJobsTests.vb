@@ -51,6 +51,23 @@ Public Class SettingsJobsTests
         End Using
     End Sub
 
+    ''' <summary>Answers PasswordSettingsForm2 with the new start-up password "pw-start-1" and PasswordForm
+    ''' with typed(); other forms go to other.</summary>
+    Private Shared Function StartupPasswordAnswer(typed As Func(Of String), other As Action(Of Form)) As Action(Of Form)
+        Return Sub(f)
+                   Dim pw2 = TryCast(f, PasswordSettingsForm2), pw = TryCast(f, PasswordForm)
+                   If pw2 IsNot Nothing Then
+                       pw2.NewPasswordBox.Text = "pw-start-1" : pw2.RetypePasswordBox.Text = "pw-start-1"
+                       pw2.BeginInvoke(Sub() pw2.OkButton.PerformClick())
+                   ElseIf pw IsNot Nothing Then
+                       pw.PasswordBox.Text = typed()
+                       pw.BeginInvoke(Sub() pw.OkButton.PerformClick())
+                   Else
+                       other(f)
+                   End If
+               End Sub
+    End Function
+
     ''' <summary>Calls a private member of the form as its control would.</summary>
     Private Shared Function Run(form As Object, name As String, ParamArray args() As Object) As Object
         Dim m = form.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -75,20 +92,12 @@ Public Class SettingsJobsTests
                 form.Show()
                 Try
                     Answering(seen,
-                        Sub(f)
-                            Dim pw2 = TryCast(f, PasswordSettingsForm2), pw = TryCast(f, PasswordForm)
-                            If pw2 IsNot Nothing Then
-                                pw2.NewPasswordBox.Text = "pw-start-1" : pw2.RetypePasswordBox.Text = "pw-start-1"
-                                pw2.BeginInvoke(Sub() pw2.OkButton.PerformClick())
-                            ElseIf pw IsNot Nothing Then
-                                pw.PasswordBox.Text = typed
-                                pw.BeginInvoke(Sub() pw.OkButton.PerformClick())
-                            Else
+                        StartupPasswordAnswer(Function() typed,
+                            Sub(f)
                                 Dim del = CType(f, DeleteDestinationForm)
                                 del.DeleteModeCombo.SelectedIndex = 0          ' all versions
                                 del.BeginInvoke(Sub() del.DeleteButton.PerformClick())
-                            End If
-                        End Sub,
+                            End Sub),
                         Sub()
                             Run(form, "EditStartupPassword")
                             Assert.Equal("pw-start-1" & ChrW(8) & ChrW(11) & "TESTPC" & TextCipher.DecryptMarked(AppSettings.ProtectedBlobA, AppStartup.HashSalt), AppStartup.SessionKey)
@@ -162,17 +171,7 @@ Public Class SettingsJobsTests
                 Dim form As New SettingsForm
                 form.Show()
                 Try
-                    Answering(seen,
-                        Sub(f)
-                            Dim pw2 = TryCast(f, PasswordSettingsForm2), pw = TryCast(f, PasswordForm)
-                            If pw2 IsNot Nothing Then
-                                pw2.NewPasswordBox.Text = "pw-start-1" : pw2.RetypePasswordBox.Text = "pw-start-1"
-                                pw2.BeginInvoke(Sub() pw2.OkButton.PerformClick())
-                            Else
-                                pw.PasswordBox.Text = typed
-                                pw.BeginInvoke(Sub() pw.OkButton.PerformClick())
-                            End If
-                        End Sub,
+                    Answering(seen, StartupPasswordAnswer(Function() typed, Nothing),
                         Sub()
                             Run(form, "EditStartupPassword")
                             Cipher.SetKey(AppSettings.CipherState, AppStartup.MachineKey)       ' as Main keys it
