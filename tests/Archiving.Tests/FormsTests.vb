@@ -4,43 +4,6 @@
 ''' </summary>
 Public Class FormsTests
 
-    ''' <summary>The start-up state SettingsForm needs (AppStartup.Main sets it), on a clean store.</summary>
-    Private Shared Sub WithSettingsSession(body As Action)
-        Dim savedOptions = AppSettings.ActiveOptions
-        Dim savedState = AppSettings.CipherState
-        Dim savedMachineKey = AppStartup.MachineKey
-        Dim savedMachineName = AppStartup.MachineName
-        Dim savedRank = AppStartup.AuthRank
-        Dim savedSession = AppStartup.ActiveSession
-        Dim savedBack = AppSettings.HeaderBackColor
-        Dim savedFore = AppSettings.HeaderForeColor
-        Try
-            TextCipher.LoadTables()
-            AppSettings.ClearStartupSettings()
-            AppStartup.MachineName = "TESTPC"
-            AppStartup.MachineKey = AppStartup.MachineName & TextCipher.DecryptMarked(AppSettings.ProtectedBlobA, AppStartup.HashSalt)
-            Assert.True(LicenseStore.IsStoredCodeValid(), "options load only on an intact install")
-            Cipher.SetKey(AppSettings.CipherState, AppStartup.MachineKey)
-            AppSettings.LoadOptions(AppSettings.ActiveOptions)
-            AppStartup.AuthRank = 0
-            AppStartup.ActiveSession = New HelpIndex("http://127.0.0.1:9/")
-            AppSettings.HeaderBackColor = System.Drawing.Color.White
-            AppSettings.HeaderForeColor = System.Drawing.Color.DarkGreen
-            body()
-        Finally
-            AppSettings.ClearStartupSettings()
-            AppSettings.ClearSettings()
-            AppSettings.ActiveOptions = savedOptions
-            AppSettings.CipherState = savedState
-            AppStartup.MachineKey = savedMachineKey
-            AppStartup.MachineName = savedMachineName
-            AppStartup.AuthRank = savedRank
-            AppStartup.ActiveSession = savedSession
-            AppSettings.HeaderBackColor = savedBack
-            AppSettings.HeaderForeColor = savedFore
-        End Try
-    End Sub
-
     ''' <summary>
     ''' Every tab opens filled from the settings; a partner with method ２重暗号 and two passwords is
     ''' saved through SaveDestination (what 登録 runs; the click itself ends in a modal "完了" box, and
@@ -49,8 +12,8 @@ Public Class FormsTests
     ''' </summary>
     <Fact>
     Public Sub PartnerRegisteredInSettingsFormIsListedAfterReopening()
-        WithSettingsSession(
-            Sub()
+        SettingsJobsTests.WithSettings(
+            Sub(dir)
                 Dim partner = "相手先テスト'2501"
                 Dim form As New SettingsForm
                 form.Show()

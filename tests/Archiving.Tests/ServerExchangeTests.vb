@@ -41,23 +41,6 @@ Public Class ServerExchangeTests
         End Using
     End Sub
 
-    ''' <summary>Runs body while a timer hands every modal window it opens to answer, once, on the tick after
-    ''' it was first seen (so its Load is over). answer must not open a modal window itself (the timer waits).</summary>
-    Private Shared Sub AnswerModals(body As Action, answer As Action(Of Form))
-        Dim seen As New Dictionary(Of Form, Integer)
-        Using t As New System.Windows.Forms.Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToList()
-                                       seen(f) = If(seen.ContainsKey(f), seen(f), 0) + 1
-                                       If seen(f) = 2 Then answer(f)
-                                       If seen(f) = 150 Then f.Close()     ' left unanswered: never hang the run
-                                   Next
-                               End Sub
-            t.Start()
-            body()
-        End Using
-    End Sub
-
     ''' <summary>D5: fip_permission.txt comes down into the editor and the edited text goes back up; refusals stay negative.</summary>
     <Fact>
     Public Sub PermissionFileRoundTripAndRefusals()
@@ -67,13 +50,14 @@ Public Class ServerExchangeTests
                 Dim shown = ""
                 Dim rtn = 0
                 Using lbl As New Label
-                    AnswerModals(Sub() rtn = RemoteFileSync.EditPermissionFile(work, url, Id, Pw, lbl),
+                    SettingsJobsTests.Answering(New List(Of String),
                                  Sub(f)
                                      Dim editor = DirectCast(f, TextEditorForm)
                                      shown = editor.EditorTextBox.Text
                                      editor.EditorTextBox.Text = shown & "192.0.2.7" & vbCrLf
                                      editor.RunMenuItem.PerformClick()     ' 許可IP 更新
-                                 End Sub)
+                                 End Sub,
+                                 Sub() rtn = RemoteFileSync.EditPermissionFile(work, url, Id, Pw, lbl))
                 End Using
                 Assert.True(rtn >= 1)
                 Assert.Equal("127.0.0.1" & vbCrLf, shown)
@@ -111,14 +95,15 @@ Public Class ServerExchangeTests
                 Dim outDir = work & "out/"
                 IO.Directory.CreateDirectory(outDir)
                 ' Opening the CSV and its folder fails without a desktop: that box is closed, the error ignored.
-                AnswerModals(Sub()
+                SettingsJobsTests.Answering(New List(Of String), Sub(f) f.Close(),
+                             Sub()
                                  Try
                                      Using lbl As New Label
                                          RemoteFileSync.DownloadAndConvertAccessLog("setpw-pass", outDir, work, url, Id, Pw, lbl)
                                      End Using
                                  Catch ex As ComponentModel.Win32Exception
                                  End Try
-                             End Sub, Sub(f) f.Close())
+                             End Sub)
                 Dim rows = IO.File.ReadAllLines(outDir & "faccess.CSV", Text.Encoding.GetEncoding("shift_jis"))
                 Assert.Equal(3, rows.Length)
                 Assert.StartsWith("結果,日付,時刻,IPAddress,CMD,種別,判定,FileID", rows(0))
@@ -159,23 +144,19 @@ Public Class ServerExchangeTests
                     Dim mode = 1, host = "", user = "", pass = "", bypass = ""
                     Dim rtn = 0
                     Dim boxes As New List(Of String)
-                    AnswerModals(Sub() rtn = HelpIndexConfig.EditHelpIndexSettings(mode, host, user, pass, bypass),
+                    SettingsJobsTests.Answering(boxes,
                                  Sub(f)
-                                     Dim dialog = TryCast(f, ProxySettingsForm)
-                                     If dialog Is Nothing Then
-                                         boxes.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
-                                         f.Close()
-                                     Else
-                                         dialog.AddressTextBox.Text = "http://127.0.0.1"
-                                         dialog.PortTextBox.Text = port.ToString
-                                         ' after this tick: the test's result box needs the timer again
-                                         dialog.BeginInvoke(New Action(Sub()
-                                                                           dialog.ProxyTestButton.PerformClick()
-                                                                           dialog.OkButton.PerformClick()
-                                                                       End Sub))
-                                     End If
-                                 End Sub)
-                    Assert.StartsWith("成功！", boxes.Single())
+                                     Dim dialog = CType(f, ProxySettingsForm)
+                                     dialog.AddressTextBox.Text = "http://127.0.0.1"
+                                     dialog.PortTextBox.Text = port.ToString
+                                     ' after this tick: the test's result box needs the timer again
+                                     dialog.BeginInvoke(New Action(Sub()
+                                                                       dialog.ProxyTestButton.PerformClick()
+                                                                       dialog.OkButton.PerformClick()
+                                                                   End Sub))
+                                 End Sub,
+                                 Sub() rtn = HelpIndexConfig.EditHelpIndexSettings(mode, host, user, pass, bypass))
+                    Assert.StartsWith("成功！", boxes.Single(Function(t) t <> "ProxySettingsForm"))
                     Assert.Equal(1, rtn)
                     Assert.Equal(2, AppSettings.ActiveOptions.SelectedIndex)
                     Assert.Equal($"http://127.0.0.1:{port}", AppSettings.ActiveOptions.LaunchArgs)
@@ -187,7 +168,7 @@ Public Class ServerExchangeTests
                                              "' Miroza_Help_Index" & vbCrLf & "kihon_settei=pages/" & index & ".html" & vbCrLf)
                         help = New HelpIndex(o.HelpUrl, o.SelectedIndex, o.LaunchArgs, o.StartupScript, o.ShellMenuText, "")
                         ' the browser cannot be started here: that error box is closed
-                        AnswerModals(Sub() help.DisplayHelp("kihon_settei", Nothing, ""), Sub(f) f.Close())
+                        SettingsJobsTests.Answering(New List(Of String), Sub(f) f.Close(), Sub() help.DisplayHelp("kihon_settei", Nothing, ""))
                         IO.File.Delete(IO.Path.Combine(data, "help", "fcode", index))
                     Next
                     ' "http:/" is how ckConvert3DotWeb joins it; browsers read it as "http://"

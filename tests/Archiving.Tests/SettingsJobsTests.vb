@@ -7,7 +7,7 @@ Public Class SettingsJobsTests
     Private Const Flags As String = "Fcode"
 
     ''' <summary>Main's state for SettingsForm; the start-up flag, session key and log are put back afterwards.</summary>
-    Private Shared Sub WithSettings(body As Action(Of String))
+    Friend Shared Sub WithSettings(body As Action(Of String))
         Dim session = AppStartup.ActiveSession, sessionKey = AppStartup.SessionKey, log = AppStartup.Log
         Try
             WithProgramState(
@@ -27,7 +27,7 @@ Public Class SettingsJobsTests
 
     ''' <summary>Runs body while every modal window seen on two ticks is answered: message boxes
     ''' (text to seen) get "Yes" if offered, else close; other forms go to answer (by name to seen).</summary>
-    Private Shared Sub Answering(seen As List(Of String), answer As Action(Of Form), body As Action)
+    Friend Shared Sub Answering(seen As List(Of String), answer As Action(Of Form), body As Action)
         Dim ticks As New Dictionary(Of Form, Integer)
         Using t As New System.Windows.Forms.Timer With {.Interval = 50}
             AddHandler t.Tick,
