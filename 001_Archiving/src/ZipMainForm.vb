@@ -17,7 +17,7 @@ Public Class ZipMainForm
         FillPartnerList("")
     End Sub
 
-    ''' <summary>相手先一覧を読み直し、selectName（無ければ 標準設定）を選ぶ</summary>
+    ''' <summary>相手先一覧を読み直し、selectName（無ければ 標準設定）を選ぶ。Zip(PWなし) は設定で表示する時、2番目</summary>
     Private Sub FillPartnerList(ByVal selectName As String)
         ' FillComboFromSettings は一覧を ByRef で削るので、写しを渡す
         Dim list As String = AppSettings.ActiveOptions.OnlineBackupTargets
@@ -26,6 +26,7 @@ Public Class ZipMainForm
             If CStr(PartnerComboBox.Items(i)).Trim = "" Then PartnerComboBox.Items.RemoveAt(i)
         Next
         PartnerComboBox.Items.Insert(0, DefaultEntryName)
+        If AppSettings.ActiveOptions.ZipNoPasswordMode = 1 Then PartnerComboBox.Items.Insert(1, AppSettings.ZipNoPwName)
         PartnerComboBox.SelectedIndex = Math.Max(0, PartnerComboBox.Items.IndexOf(selectName))
     End Sub
 
@@ -137,6 +138,7 @@ Public Class ZipMainForm
         settings.ShowDialog()
         If settings.LastDestination <> "" Then selectName = settings.LastDestination
         settings.Dispose()
+        AppStartup.FillCipherOptions(MethodComboBox, AppSettings.ActiveOptions.CompressSelectMode)
         FillPartnerList(selectName)
     End Sub
 

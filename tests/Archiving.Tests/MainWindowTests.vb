@@ -52,6 +52,7 @@ Public Class MainWindowTests
     ''' <summary>
     ''' A file dropped on the main window with a registered partner selected is zipped with the
     ''' partner's password into the output folder; dropping that .Zip decrypts it with the same partner.
+    ''' Zip(PWなし) is second in the list and zips without a password; 詳細設定 refills the method list.
     ''' </summary>
     <Fact>
     Public Sub DroppedFileIsEncryptedForThePartnerAndTheZipDecrypted()
@@ -72,6 +73,32 @@ Public Class MainWindowTests
                     IO.File.Delete(dir & "/doc.txt")
                     Assert.True(form.ProcessFiles({zip}) > 0)
                     Assert.Equal("秘密の内容 Taro'2401", ExtractedText(dir & "/out"))
+
+                    ' Zip(PWなし) (ZipNoPasswordMode 1), saved at start-up as AppStartup does: a plain zip.
+                    Dim plain As AppSettings.CodeEntry = Nothing
+                    AppSettings.ResetEntry(plain)
+                    plain.EntryCode = AppSettings.ZipNoPwName : plain.CmpTool = 7
+                    AppSettings.SaveEntry(plain)
+                    Assert.Equal(AppSettings.ZipNoPwName, form.PartnerComboBox.Items(1))
+                    form.PartnerComboBox.SelectedIndex = 1
+                    IO.File.WriteAllText(dir & "/plain.txt", "平文")
+                    Assert.True(form.ProcessFiles({dir & "/plain.txt"}) > 0)
+                    Assert.Equal(0, AppStartup.CheckArchiveType(dir & "/out/plain.Zip"))
+
+                    ' 詳細設定 → 動作設定 「無限鍵暗号」 → 登録 → 閉じる refills the method list.
+                    SettingsJobsTests.Answering(New List(Of String),
+                        Sub(f)
+                            Dim settings = TryCast(f, SettingsForm)
+                            If settings Is Nothing Then Return
+                            settings.MainTabControl.SelectedTab = settings.FifthTabPage
+                            settings.OptionTwoCheck.Checked = True
+                            settings.BeginInvoke(Sub()
+                                                     settings.NineteenthButton.PerformClick()
+                                                     settings.Close()
+                                                 End Sub)
+                        End Sub,
+                        Sub() form.SettingsButton.PerformClick())
+                    Assert.Contains("無限鍵暗号", form.MethodComboBox.Items.Cast(Of String)())
                     form.Close()
                 End Using
             End Sub)
