@@ -128,10 +128,13 @@ Public Class StartupJobsTests
     ''' named RallaliaUp_* is refused without one. Shortcut (F3): COM fails on Mono and a box says so.
     ''' </summary>
     <Fact>
-    Public Sub UpdatePackageAndShortcutFailAsTheCodeIntends()
+    Public Sub UpdatePackageFailsAsTheCodeIntendsAndTheShortcutIsMadeOnce()
         EngineTestSupport.WithProgramState(
             Sub(dir)
                 Dim seen As New List(Of String)
+                Dim desktop = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
+                IO.Directory.CreateDirectory(desktop)
+                IO.File.Delete(desktop & "/Fcode_.lnk")
                 EngineTestSupport.CreateFolders(dir & "/pkg")
                 IO.File.WriteAllText(dir & "/pkg/Tool.dll", "new version")
                 Dim pkg = dir & "/pkg/RallaliaUp_2.zip"
@@ -151,7 +154,11 @@ Public Class StartupJobsTests
                 Assert.Equal(-1, result)
                 Assert.Contains(seen, Function(t) t.Contains("解凍失敗"))
                 Assert.False(IO.File.Exists(Application.StartupPath & "/Tool.dll"))
-                Assert.Contains(seen, Function(t) t.Contains("ショートカット作成 失敗"))
+                Assert.DoesNotContain(seen, Function(t) t.Contains("ショートカット"))
+                Dim link = IO.File.ReadAllText(desktop & "/Fcode_.lnk")
+                Assert.Contains("TargetPath=" & Application.StartupPath & "\Fcode.exe" & vbLf, link)
+                Assert.Equal(0, New FileManager().CreateShortcut("/elsewhere/Other.exe", "Fcode_.lnk"))
+                Assert.Equal(link, IO.File.ReadAllText(desktop & "/Fcode_.lnk"))
             End Sub)
     End Sub
 
