@@ -125,7 +125,8 @@ Public Class StartupJobsTests
     ''' <summary>
     ''' Update package (F1): it is extracted with the fixed package password (a placeholder here), so a
     ''' package made with any other password is refused with a box and nothing is copied; a file not
-    ''' named RallaliaUp_* is refused without one. Shortcut (F3): COM fails on Mono and a box says so.
+    ''' named RallaliaUp_* is refused without one. Shortcut (F3): it is written to the desktop folder with
+    ''' no box, and a second call leaves it as it is.
     ''' </summary>
     <Fact>
     Public Sub UpdatePackageFailsAsTheCodeIntendsAndTheShortcutIsMadeOnce()
