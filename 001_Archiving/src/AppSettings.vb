@@ -995,12 +995,12 @@ Module AppSettings
         entry.CmpMode = CInt(Val(Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey12, "")), False, False)))
 
         decodeFlag = False
-        ' CmpTool ends as 7 only when the stored value is empty and the entry has a code.
-        ' Every other case, including any stored number, gives 0.
+        ' CmpTool ends as 7 when the stored value is empty and the entry has a code.
+        ' A stored number is kept; an empty value without a code gives 0.
         valueText = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey13, "")), decodeFlag, False)
         If valueText = "" And Not (entry.EntryCode.Trim() = "") Then
             valueText = (7).ToString()
-        Else
+        ElseIf valueText = "" Then
             valueText = (0).ToString()
         End If
         entry.CmpTool = CInt(Val(valueText))

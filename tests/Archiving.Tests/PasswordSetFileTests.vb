@@ -79,6 +79,8 @@ Public Class PasswordSetFileTests
                 AppSettings.LoadOptions(AppSettings.ActiveOptions)
                 AppSettings.LoadEntry(partner.EntryCode, imported)
                 Assert.Equal({partner.EntryCode, "相手pw1", "相手pw2", "4"}, {imported.EntryCode, imported.PasswordText, imported.PasswordExtra, CStr(imported.CmpMode)})
+                ' An imported partner is locked: its passwords and mode can't be changed.
+                Assert.Equal(-1, AppSettings.ApplyCompressMode(imported, partner.EntryCode, 4, "相手pw1", "other"))
                 Assert.Equal(1, Crypto.Decrypt(imported, dir & "\sent\報告書.Fx", dir & "\opened", logger))
                 EngineTestSupport.AssertSameFiles(files, dir & "\opened")
             End Sub)
