@@ -323,11 +323,11 @@ Module Crypto
             Return 7
         End If
 
-        ' PackFiles receives PasswordText as stored, not the trimmed Fcode_Pass1, so
-        ' surrounding spaces are passed on. The bars go in as prgr_bar then prgr_bar2, the
+        ' PackFiles receives the trimmed Fcode_Pass1, matching the trimmed input of the
+        ' decrypt dialogs. The bars go in as prgr_bar then prgr_bar2, the
         ' reverse of the parameter order.
         rrr = ArchiveApi.PackFiles(lsx_out, fnms, enmode.PasswordExtra,
-                                   enmode.PasswordText, AppSettings.ConvertCmpModeToCmpTool(enmode.CmpMode),
+                                   Fcode_Pass1, AppSettings.ConvertCmpModeToCmpTool(enmode.CmpMode),
                                    AppSettings.ActiveOptions.IncludedExtensions, AppSettings.ActiveOptions.ExcludedPatterns,
                                    prgr, prgr1, prgr_bar, prgr_bar2)
 
