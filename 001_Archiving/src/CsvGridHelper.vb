@@ -344,6 +344,7 @@ Partial Public Class CsvGridHelper
                     ' A row whose field count differs from the map aborts the whole import
                     ' with -1. Rows already added stay in the grid.
                     If dgvtop < 0 Then
+                        grid.ResumeLayout()
                         Return -1
                     End If
                     ' The label is refreshed every 100 lines and DoEvents runs every 1000,
@@ -429,6 +430,7 @@ Partial Public Class CsvGridHelper
                 Else
                     dgvtop = AddCsvRowCore(grid, itemMap, lines(dgrowcount), level, columnstart)
                     If dgvtop < 0 Then
+                        grid.ResumeLayout()
                         Return -1
                     End If
                     If (dgrowcount Mod 100) = 0 Then
@@ -446,6 +448,7 @@ Partial Public Class CsvGridHelper
         Next dgrowcount
         ' redraw is False here, so FinalizeGridLayout does not call ResumeLayout.
         Call FinalizeGridLayout(grid, False)
+        grid.ResumeLayout()
 
         Return lines.Length
     End Function
