@@ -142,6 +142,8 @@ Public Class FileDownloader
         Catch ex As Exception
             rtMessage = ex.Message
             iwkRtn = -1
+        Finally
+            iwkClient.Dispose()
         End Try
 
         Return iwkRtn
@@ -213,17 +215,17 @@ Public Class FileDownloader
 
             ' FileMode.Create truncates any existing file, so each run replaces the previous
             ' download.
-            Dim iwkFile As New System.IO.FileStream(pvFileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-            Do
-                ' The body is copied in 1024-byte chunks. A Read that returns 0 marks the end
-                ' of the response body.
-                Dim iwkReadSize As Integer = iwkStream.Read(iwkBuf, 0, iwkBuf.Length)
-                If iwkReadSize = 0 Then
-                    Exit Do
-                End If
-                iwkFile.Write(iwkBuf, 0, iwkReadSize)
-            Loop
-            iwkFile.Close()
+            Using iwkFile As New System.IO.FileStream(pvFileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                Do
+                    ' The body is copied in 1024-byte chunks. A Read that returns 0 marks the end
+                    ' of the response body.
+                    Dim iwkReadSize As Integer = iwkStream.Read(iwkBuf, 0, iwkBuf.Length)
+                    If iwkReadSize = 0 Then
+                        Exit Do
+                    End If
+                    iwkFile.Write(iwkBuf, 0, iwkReadSize)
+                Loop
+            End Using
             iwkStream.Close()
 
             ' Returning here still runs Finally, which closes the response. Closing the stream
@@ -231,6 +233,8 @@ Public Class FileDownloader
             Return 1
 
         Catch ex As System.Net.WebException
+            ' The error response is closed in Finally, like a successful one.
+            iwkResponse = CType(ex.Response, System.Net.HttpWebResponse)
             If ex.Status = System.Net.WebExceptionStatus.ProtocolError Then
                 If CType(ex.Response, System.Net.HttpWebResponse).StatusCode <> System.Net.HttpStatusCode.ProxyAuthenticationRequired Then
                     Return 1
