@@ -513,7 +513,7 @@ Retry_Lbl:
                     If Settings.ProxyAddress.Trim = "" Then
                         FWebreq.Proxy = Nothing
                     Else
-                        If (Settings.ProxyBypass Is Nothing) <= False Then
+                        If Not (Settings.ProxyBypass Is Nothing) Then
                             FWebProxy = New System.Net.WebProxy(Settings.ProxyAddress, True, Settings.ProxyBypass)
                         Else
                             FWebProxy = New System.Net.WebProxy(Settings.ProxyAddress)
@@ -661,21 +661,25 @@ Retry_Lbl:
             Return 1
             '--------------------------------------------
         Catch wex As WebException
+            Sys.Dispose()
             ' Only a protocol error with status 407 or 401 maps to -407 or -401. Every other
             ' WebException returns -8, which is retried.
             If wex.Status = System.Net.WebExceptionStatus.ProtocolError Then
                 If CType(wex.Response, System.Net.HttpWebResponse).StatusCode =
                     System.Net.HttpStatusCode.ProxyAuthenticationRequired Then
                     ErrorMessage = wex.Message
+                    wex.Response.Close()
                     Return -407
                 ElseIf CType(wex.Response, System.Net.HttpWebResponse).StatusCode =
                     System.Net.HttpStatusCode.Unauthorized Then
                     ErrorMessage = wex.Message
+                    wex.Response.Close()
                     Return -401
                 End If
             End If
 
             ErrorMessage = wex.Message
+            If wex.Response IsNot Nothing Then wex.Response.Close()
             Return -8
 
         Catch ex As Exception
