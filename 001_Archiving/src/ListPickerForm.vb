@@ -239,6 +239,9 @@ Partial Public Class ListPickerForm
         If e.KeyData = Keys.Enter Then
             ' Marked handled so the grid does not also act on Enter as its own key.
             e.Handled = True
+            If ResultGrid.CurrentCell Is Nothing Then
+                Exit Sub
+            End If
             Dim iRowNo As Integer = ResultGrid.CurrentCell.RowIndex
             SendDataGridView(iRowNo)
         End If
