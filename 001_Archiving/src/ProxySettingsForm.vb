@@ -34,8 +34,9 @@ Public Class ProxySettingsForm
         ' Integer "/" yields a Double, which is rounded when assigned. For example, (1920 - 361) /
         ' 2 = 779.5 rounds to 780.
         Me.Location = New System.Drawing.Point((Yspt_Width - Me.Width) / 2, (Yspt_Height - Me.Height) / 2)
-        AddressTextBox.Text = mobj_Url.TextBeforeFirst(ProxyAddress.Trim(), ":")
-        PortTextBox.Text = mobj_Url.TextAfterFirst(ProxyAddress.Trim, ":")
+        ' OkButton_Click stores address & ":" & port, so the port follows the last colon.
+        AddressTextBox.Text = mobj_Url.TextBeforeLast(ProxyAddress.Trim(), ":")
+        PortTextBox.Text = mobj_Url.TextAfterLast(ProxyAddress.Trim, ":")
 
 
         LoginIdTextBox.Text = LoginId.Trim
@@ -88,7 +89,7 @@ Public Class ProxySettingsForm
         Sbrt_ERR_OS = ""
 
         '存在チェック
-        If Me.IeProxyCheckBox.Checked = False And Sbrt_Server = "" Then
+        If Me.IeProxyCheckBox.Checked = False And Me.AddressTextBox.Text.Trim = "" Then
             MessageBox.Show("プロキシサーバの" + vbCrLf + "アドレスが指定されていません。", _
                                 "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.AddressTextBox.Focus()

@@ -160,6 +160,16 @@ Public Class ServerExchangeTests
                     Assert.Equal(1, rtn)
                     Assert.Equal(2, AppSettings.ActiveOptions.SelectedIndex)
                     Assert.Equal($"http://127.0.0.1:{port}", AppSettings.ActiveOptions.LaunchArgs)
+                    ' Reopened, the form splits the saved address at its last colon.
+                    Dim shown = ""
+                    SettingsJobsTests.Answering(boxes,
+                                 Sub(f)
+                                     Dim dialog = CType(f, ProxySettingsForm)
+                                     shown = dialog.AddressTextBox.Text & " " & dialog.PortTextBox.Text
+                                     dialog.Close()
+                                 End Sub,
+                                 Sub() HelpIndexConfig.EditHelpIndexSettings(mode, host, user, pass, bypass))
+                    Assert.Equal($"http://127.0.0.1 {port}", shown)
 
                     Dim o = AppSettings.ActiveOptions
                     Dim help As HelpIndex = Nothing
