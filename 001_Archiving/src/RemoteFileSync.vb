@@ -73,7 +73,7 @@ Module RemoteFileSync
 
         ' Each LF becomes CRLF so lines break in the Windows text box. Nothing here converts them
         ' back before upload.
-        locSt = locSt.Replace(vbLf, vbCrLf)
+        locSt = locSt.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
         '====
         locFPth = ""
         locWin = New TextEditorForm
@@ -148,7 +148,7 @@ Module RemoteFileSync
 
         Dim strExcelFil As String
 
-        Dim oFso As System.IO.StreamReader
+        Dim oFso As System.IO.StreamReader = Nothing
 
         loading.Text = "AccessLog DownLoad .."
 
@@ -231,6 +231,7 @@ Module RemoteFileSync
             oFso.Close()
 
         Catch ex As Exception
+            If oFso IsNot Nothing Then oFso.Close()
             MessageBox.Show("Error on SetPw_AccessLogDownLoad" & vbNewLine & vbNewLine &
                             "アクセルログの解析に失敗しました。" & vbNewLine & vbNewLine & vbNewLine & ex.Message, "",
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -305,7 +306,7 @@ Module RemoteFileSync
         clsCGI = New HttpFileClient(locCgiEnt, "", "", "", False)
         locCnt = clsCGI.DownloadFile("FC11", strEnvFil, SrvUrl, locerr_message, loading, locFileSize, loadLocalPC, locexec_file, locID)
         If locCnt < 0 Then
-            MessageBox.Show("ダウンロードに失敗しました。" & vbNewLine & vbNewLine & "Status=" & locRturn & vbNewLine &
+            MessageBox.Show("ダウンロードに失敗しました。" & vbNewLine & vbNewLine & "Status=" & locCnt & vbNewLine &
                             "ErrorCd=" & locerr_message & vbNewLine &
                             clsCGI.ErrorMessage, "",
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -362,7 +363,7 @@ Module RemoteFileSync
         clsCGI = New HttpFileClient(locCgiEnt, "", "", "", False)
         locCnt = clsCGI.UploadFile("FC10", strEnvFil & locTarFil, locTarFil, locerr_message, loading, 0, loadLocalPC, locexec_file, locID)
         If locCnt < 0 Then
-            MessageBox.Show("アップロードに失敗しました。" & vbNewLine & vbNewLine & "Status=" & locRturn & vbNewLine &
+            MessageBox.Show("アップロードに失敗しました。" & vbNewLine & vbNewLine & "Status=" & locCnt & vbNewLine &
                             "ErrorCd=" & locerr_message & vbNewLine &
                             clsCGI.ErrorMessage, "",
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
