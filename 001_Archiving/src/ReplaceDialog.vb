@@ -122,6 +122,8 @@ Public Class ReplaceDialog
         ' Replace acts only on a match found earlier by 次検索 or 置換. -1 means none has been found
         ' yet.
         If intLastReplace < 0 Then Exit Sub
+        If intLastReplace + strSerch.Length > _targetTextBox.Text.Length OrElse
+            String.Compare(_targetTextBox.Text, intLastReplace, strSerch, 0, strSerch.Length, StringComparison.OrdinalIgnoreCase) <> 0 Then Exit Sub
 
         strEditorText = _targetTextBox.Text
 
@@ -129,7 +131,7 @@ Public Class ReplaceDialog
         strWkPrev = _targetTextBox.Text.Substring(0, intLastReplace)
         ' Mid is 1-based, so the text after the match starts at intLastReplace + length + 1. For
         ' "abcXYdef" with a match of "xy" at 3, the prefix is "abc" and Mid(text, 6, 3) gives
-        ' "def". The match is assumed to still sit at intLastReplace.
+        ' "def". The match was checked above to still sit at intLastReplace.
         strWkAfter = Mid(_targetTextBox.Text, intLastReplace + strSerch.Length + 1, _targetTextBox.Text.Length - (intLastReplace + strSerch.Length))
         _targetTextBox.Text = strWkPrev & strRep & strWkAfter
 
