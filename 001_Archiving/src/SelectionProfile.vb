@@ -345,7 +345,11 @@ Public Class SelectionProfile
             For iC As Integer = 0 To aAlias.Length - 1
                 If szFind = aAlias(iC) Then
                     bFound = True
-                    aTemp(iL) = aKeyword(iC)(0)
+                    If Array.IndexOf(aTemp, aKeyword(iC)(0), 0, iL) < 0 Then
+                        aTemp(iL) = aKeyword(iC)(0)
+                    Else
+                        aTemp(iL) = ""
+                    End If
                     Exit For
                 End If
             Next
@@ -406,7 +410,7 @@ Public Class SelectionProfile
                 If iFound >= 0 Then
                     '既存のキーに追加
                     ReDim Preserve aKeyword(iFound)(aKeyword(iFound).Length)
-                    aKeyword(iFound)(aKeyword(iFound).Length - 1) = aRowData(iL)
+                    aKeyword(iFound)(aKeyword(iFound).Length - 1) = aRowData(iL).Trim
                 Else
                     '新しいキー
                     iNew = aAlias.Length
