@@ -265,6 +265,7 @@ Partial Public Class SettingsForm
             frm.ShowDialog()
             ' A Result below 1 means nothing was entered, and nothing is opened.
             If Not frm.Result >= 1 Then
+                frm.Dispose()
                 Exit Sub
             End If
             strXWk = frm.Password.Trim
