@@ -319,6 +319,7 @@ Module TextCipher
         Dim randomValue As Long
         Dim rng As New System.Security.Cryptography.RNGCryptoServiceProvider
         rng.GetBytes(bytes)
+        rng.Dispose()
         randomValue = 0
         randomValue = ((bytes(0) * 256 + bytes(1)) * 256 + bytes(2)) * 256L + bytes(3)
         If range < 0 Then range *= -1
