@@ -298,6 +298,7 @@ Public Class TextEditorForm
                     'コントロールを閉じる
                     sw.Close()
                     stm.Close()
+                    filename = sfd.FileName
                 End If
             End If
 
