@@ -109,7 +109,12 @@ Module UpdateHelper
             System.IO.File.Copy(vtPath, vPath)
 
         Catch ex As Exception
-
+            Call MessageBox.Show("<< アップデートエラー >>" & vbCrLf & vbCrLf _
+                              & "ファイルのコピー失敗。" & vbCrLf & vbCrLf _
+                              & "ファイル= " & vPath & vbCrLf & ex.Message _
+                              , "" _
+                              , MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return (-1)
         End Try
 
         Return (1)
