@@ -554,7 +554,7 @@ Public Class WebDavClient
             bytes(i) = Convert.ToInt32(pair, 16)
         Next
         result = System.Text.Encoding.GetEncoding(65001).GetString(bytes)
-        Return result.Trim
+        Return result
     End Function
     Public Function ToHexShiftJis(ByVal text As String) As String
         Dim bytes() As Byte = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(text)
@@ -583,7 +583,7 @@ Public Class WebDavClient
         Next
 
         result = System.Text.Encoding.GetEncoding(932).GetString(bytes)
-        Return result.Trim
+        Return result
     End Function
     ''' <summary>
     ''' HTTPヘッダのバリュー部を返す。
@@ -842,10 +842,10 @@ Public Class WebDavClient
 
         Dim result As String = name.Trim
         If serial > 0 Then
-            result += SplitSuffix + utilities.RightChars("00000" + serial.ToString, 3)
+            result += splitMark + utilities.RightChars("00000" + serial.ToString, 3)
         End If
         If block > 0 Then
-            result += BlockSuffix + block.ToString
+            result += blockMark + block.ToString
         End If
 
 
@@ -989,8 +989,8 @@ Public Class WebDavClient
         name = utilities.TrimSuffix(name, ".ru")
         name = utilities.TrimSuffix(name, ".de")
         name = utilities.TrimSuffix(name, ".mobi")
-        name = name.Replace(".com", "")
-        name = name.Replace(".co", "")
+        name = utilities.TrimSuffix(name, ".com")
+        name = utilities.TrimSuffix(name, ".co")
         name = name.Replace("webdav-", "")
         position = name.LastIndexOf(".")
         If position < 0 Then
