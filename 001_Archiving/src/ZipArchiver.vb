@@ -557,7 +557,7 @@ Public Class ZipArchiver
                 End If
 
                 If prm_sPass.Trim() <> "" Then
-                    zip1.Password = prm_sPass.Trim()
+                    zip1.Password = prm_sPass
                 End If
 
                 ' Files that already exist at the destination are overwritten without prompting.
@@ -692,7 +692,7 @@ Public Class ZipArchiver
         ' bytes stored as 400 gives a ratio of 60.
         For j = 0 To entryList.Length - 1
             sFiles = sFiles & entryList(j).FileName & ","
-            sFiles = sFiles & entryList(j).ModifiedTime.ToString("yyyy/MM/dd hh:mm:ss") & ","
+            sFiles = sFiles & entryList(j).ModifiedTime.ToString("yyyy/MM/dd HH:mm:ss") & ","
             sFiles = sFiles & entryList(j).UncompressedSize.ToString & ","
             sFiles = sFiles & entryList(j).CompressedSize.ToString & ","
             ' "#.#" prints 62.34 as "62.3" and prints 0 as an empty string.
