@@ -149,7 +149,7 @@ Public Class AssociationForm
             Dim AppName As String = infoFile.ProductName
 
             ' For a ProductName of "Foo" the type key is "Foo.0". Both extensions point at this
-            ' same key, so unregistering one deletes the key the other still uses.
+            ' same key, so unregistering one keeps the key while the other still uses it.
             Dim FileTypeName As String = AppName + ".0"
 
 
@@ -239,7 +239,22 @@ Public Class AssociationForm
             ' is not registered returns -1. If the extension key is missing, the type key is never
             ' reached.
             Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree(Prm_Ext)
-            Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree(FileTypeName)
+
+            ' The type key is shared, so it is kept while another extension still points at it.
+            Dim TypeInUse As Boolean = False
+            For Each OtherExt As String In New String() {Prm_Fx, Prm_Zip}
+                Dim OtherKey As Microsoft.Win32.RegistryKey = _
+                        Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(OtherExt)
+                If OtherKey IsNot Nothing Then
+                    If String.Equals(CStr(OtherKey.GetValue("")), FileTypeName, StringComparison.OrdinalIgnoreCase) Then
+                        TypeInUse = True
+                    End If
+                    OtherKey.Close()
+                End If
+            Next
+            If Not TypeInUse Then
+                Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree(FileTypeName)
+            End If
 
 
             Return (1)

@@ -22,9 +22,11 @@ Public Class AssociationFormTests
             Assert.Equal(1, form.UnregisterFileType(".Fx", exe))
             Assert.Null(Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(".Fx"))
             Assert.NotNull(Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(".Zip"))
-            ' The shared type key went with the first removal: the second removes .Zip, then fails.
-            Assert.Equal(-1, form.UnregisterFileType(".Zip", exe))
+            ' The shared type key stays while .Zip points at it, and goes with the second removal.
+            Assert.NotNull(Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(typeName))
+            Assert.Equal(1, form.UnregisterFileType(".Zip", exe))
             Assert.Null(Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(".Zip"))
+            Assert.Null(Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(typeName))
         End Using
     End Sub
 
