@@ -260,6 +260,8 @@ Public Class ClientBase
             WriteAccessLog(argCmd, (System.Environment.TickCount And Int32.MaxValue) - start, localFile)
             Return 1
         Catch wex As System.Net.WebException
+            ' The error response is closed in Finally, like a successful one.
+            res = TryCast(wex.Response, System.Net.HttpWebResponse)
             If wex.Status = System.Net.WebExceptionStatus.ProtocolError Then
                 Select Case CType(wex.Response, System.Net.HttpWebResponse).StatusCode
                     Case System.Net.HttpStatusCode.ProxyAuthenticationRequired
