@@ -1,5 +1,5 @@
 ''' <summary>
-''' SettingsForm (partner registration, C1) and the result codes of the dialogs its callers read.
+''' SettingsForm (partner registration) and the result codes of the dialogs its callers read.
 ''' Forms are shown non-modally and closed by their own buttons; nothing here shows a modal box.
 ''' </summary>
 Public Class FormsTests

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Password-set files as the program runs them: ExportPasswordSets for ticked partners (D1), then
-''' ImportPasswordSetFile(path, True) as /F runs it (D3). The sender's internet authentication is off
+''' Password-set files as the program runs them: ExportPasswordSets for ticked partners, then
+''' ImportPasswordSetFile(path, True) as /F runs it. The sender's internet authentication is off
 ''' (its default), so no report goes to a server; with no time source the import checks file dates.
 ''' </summary>
 Public Class PasswordSetFileTests

@@ -41,7 +41,7 @@ Public Class ServerExchangeTests
         End Using
     End Sub
 
-    ''' <summary>D5: fip_permission.txt comes down into the editor and the edited text goes back up; refusals stay negative.</summary>
+    ''' <summary>fip_permission.txt comes down into the editor and the edited text goes back up; refusals stay negative.</summary>
     <Fact>
     Public Sub PermissionFileRoundTripAndRefusals()
         WithServer(
@@ -78,7 +78,7 @@ Public Class ServerExchangeTests
             End Sub)
     End Sub
 
-    ''' <summary>D3 reports (FC01) land in the server log; D6 turns that log into faccess.CSV.</summary>
+    ''' <summary>Set-file import reports (FC01) land in the server log; the access-log download turns that log into faccess.CSV.</summary>
     <Fact>
     Public Sub ImportReportsReachTheAccessLogCsv()
         WithServer(
@@ -114,7 +114,7 @@ Public Class ServerExchangeTests
             End Sub)
     End Sub
 
-    ''' <summary>D3's date check asks the help server (HelpUrl) for the time; E7's test fails once it is gone.</summary>
+    ''' <summary>The set-file import's date check asks the help server (HelpUrl) for the time; the proxy test fails once it is gone.</summary>
     <Fact>
     Public Sub TimeComesFromTheHelpServer()
         WithServer(
@@ -131,7 +131,7 @@ Public Class ServerExchangeTests
             End Sub)
     End Sub
 
-    ''' <summary>E6/E7 tests and saves the proxy choice; E13 then fetches the index through it (.htm missing, .txt used) and builds the page URL.</summary>
+    ''' <summary>The proxy settings test and save the proxy choice; the help index is then fetched through it (.htm missing, .txt used) and builds the page URL.</summary>
     <Fact>
     Public Sub ProxyChoiceIsSavedAndHelpIndexFetchedThroughIt()
         WithServer(

@@ -76,10 +76,10 @@ Public Class SettingsJobsTests
     End Function
 
     ''' <summary>
-    ''' E1 start-up password set (flag "1", new session key, entries re-saved under it); C2 default partner
-    ''' saved then cleared; C4 list reordered; C5 report only after the start-up password, passwords in
-    ''' it (the closing Process.Start of the .txt fails on Mono); C3 partner deleted through
-    ''' DeleteDestinationForm; D1 refused at rank 1 (nothing written).
+    ''' Start-up password set (flag "1", new session key, entries re-saved under it); default partner
+    ''' saved then cleared; list reordered; report only after the start-up password, passwords in
+    ''' it (the closing Process.Start of the .txt fails on Mono); partner deleted through
+    ''' DeleteDestinationForm; set-file export refused at rank 1 (nothing written).
     ''' </summary>
     <Fact>
     Public Sub PartnerJobsAndStartupPassword()
@@ -158,7 +158,7 @@ Public Class SettingsJobsTests
     End Sub
 
     ''' <summary>
-    ''' F1 with a start-up password set: /E /P asks it as a file start does; the right one writes the
+    ''' The command line with a start-up password set: /E /P asks it as a file start does; the right one writes the
     ''' partner's zip, three wrong ones give a failure code and write nothing.
     ''' </summary>
     <Fact>
@@ -188,7 +188,7 @@ Public Class SettingsJobsTests
             End Sub)
     End Sub
 
-    ''' <summary>E2-E5: the save buttons of each tab write what is on screen; LoadOptions reads it back.</summary>
+    ''' <summary>The save buttons of each tab write what is on screen; LoadOptions reads it back.</summary>
     <Fact>
     Public Sub TabSaveButtonsPersistTheirFields()
         WithSettings(
@@ -224,8 +224,8 @@ Public Class SettingsJobsTests
     End Sub
 
     ''' <summary>
-    ''' B8: DoublePasswordForm with 相手先登録 ticked registers the typed partner; B9: a zip's entries are
-    ''' listed in ListPickerForm, a non-zip is refused; E9: a release key is refused, even the one
+    ''' DoublePasswordForm with 相手先登録 ticked registers the typed partner; a zip's entries are
+    ''' listed in ListPickerForm, a non-zip is refused; a release key is refused, even the one
     ''' that the blank placeholder tables would make for every name.
     ''' </summary>
     <Fact>

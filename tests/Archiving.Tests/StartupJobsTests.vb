@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Jobs that AppStartup.Main starts: Fcode.exe run as a child process on the test's sandbox (files as
-''' arguments A6, command-line exit codes A5), and the start-up steps Main calls (A8, A10) plus the
-''' option-menu jobs F1, F3, in-process. No path here ends in a box that stays open.
+''' arguments, command-line exit codes), and the start-up steps Main calls (timed removal, clean-up)
+''' plus the update package and the desktop shortcut, in-process. No path here ends in a box that stays open.
 ''' </summary>
 Public Class StartupJobsTests
 
@@ -32,8 +32,8 @@ Public Class StartupJobsTests
     End Function
 
     ''' <summary>
-    ''' Files on the command line (A6): with no default partner a file becomes a plain .Zip beside it;
-    ''' with a default partner (C2) it is encrypted with the partner's password, and that .zip given
+    ''' Files on the command line: with no default partner a file becomes a plain .Zip beside it;
+    ''' with a default partner it is encrypted with the partner's password, and that .zip given
     ''' back is extracted with it. (Each run then fails to open the folder: no shell opener on Mono.)
     ''' </summary>
     <Fact>
@@ -66,7 +66,7 @@ Public Class StartupJobsTests
             End Sub)
     End Sub
 
-    ''' <summary>/E and /D (A5): Main returns RunCommandLineMode's result as the exit code (-32 = 224 for an unknown partner).</summary>
+    ''' <summary>/E and /D: Main returns RunCommandLineMode's result as the exit code (-32 = 224 for an unknown partner).</summary>
     <Fact>
     Public Sub CommandLineModeGivesItsResultAsExitCode()
         EngineTestSupport.WithProgramState(
@@ -81,7 +81,7 @@ Public Class StartupJobsTests
     End Sub
 
     ''' <summary>
-    ''' Timed removal (A8): when the validity date has passed, Main hands the stored list of partner
+    ''' Timed removal: when the validity date has passed, Main hands the stored list of partner
     ''' names to ApplyEntries, which removes every generation of each; other partners stay.
     ''' </summary>
     <Fact>
@@ -104,7 +104,7 @@ Public Class StartupJobsTests
             End Sub)
     End Sub
 
-    ''' <summary>Clean-up (A10): files older than the days kept go, in sub-folders too; newer ones stay.</summary>
+    ''' <summary>Clean-up: files older than the days kept go, in sub-folders too; newer ones stay.</summary>
     <Fact>
     Public Sub OldOutputIsDeleted()
         Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "old-" & Guid.NewGuid().ToString("N"))
@@ -123,9 +123,9 @@ Public Class StartupJobsTests
     End Sub
 
     ''' <summary>
-    ''' Update package (F1): it is extracted with the fixed package password (a placeholder here), so a
+    ''' Update package: it is extracted with the fixed package password (a placeholder here), so a
     ''' package made with any other password is refused with a box and nothing is copied; a file not
-    ''' named RallaliaUp_* is refused without one. Shortcut (F3): it is written to the desktop folder with
+    ''' named RallaliaUp_* is refused without one. Shortcut: it is written to the desktop folder with
     ''' no box, and a second call leaves it as it is.
     ''' </summary>
     <Fact>
