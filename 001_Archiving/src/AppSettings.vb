@@ -686,35 +686,35 @@ Module AppSettings
             Exit Sub
         End If
         Dim result As Integer = 0
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "aM80Eq7Gj", Cipher.cqw(CipherState, options.NetFolderPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "Ji3WKOqGHYCg", Cipher.cqw(CipherState, options.OnlineBackupTargets.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "ZZEcvZtIi5V", Cipher.cqw(CipherState, options.PrimaryPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "XnvPIt6kJa_m", Cipher.cqw(CipherState, options.SecondaryPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "rNoLvuuksUm6wxhqn", Cipher.cqw(CipherState, options.TertiaryPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "tlvvxb6nrjAq9Eq", Cipher.cqw(CipherState, options.ExtraPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "Obctm0X9g7N3k_t", Cipher.cqw(CipherState, options.ArchivePath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey06, "AwD5wqqODd", Cipher.cqw(CipherState, options.CompressFolderPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey06, "HmlFW9zKXb", Cipher.cqw(CipherState, options.DeCompressFolderPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "Rc9N8GLyUAHoh", Cipher.cqw(CipherState, options.SelectedItem.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "MHTjV8X2JY4sao79B9s", Cipher.cqw(CipherState, options.SelectedIndex.ToString()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "aM80Eq7Gj", Cipher.EncryptText(CipherState, options.NetFolderPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "Ji3WKOqGHYCg", Cipher.EncryptText(CipherState, options.OnlineBackupTargets.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "ZZEcvZtIi5V", Cipher.EncryptText(CipherState, options.PrimaryPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "XnvPIt6kJa_m", Cipher.EncryptText(CipherState, options.SecondaryPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "rNoLvuuksUm6wxhqn", Cipher.EncryptText(CipherState, options.TertiaryPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "tlvvxb6nrjAq9Eq", Cipher.EncryptText(CipherState, options.ExtraPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "Obctm0X9g7N3k_t", Cipher.EncryptText(CipherState, options.ArchivePath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey06, "AwD5wqqODd", Cipher.EncryptText(CipherState, options.CompressFolderPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey06, "HmlFW9zKXb", Cipher.EncryptText(CipherState, options.DeCompressFolderPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "Rc9N8GLyUAHoh", Cipher.EncryptText(CipherState, options.SelectedItem.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "MHTjV8X2JY4sao79B9s", Cipher.EncryptText(CipherState, options.SelectedIndex.ToString()))
 
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "s5ryigbJuHt8kCbqj", Cipher.cqw(CipherState, options.LaunchArgs.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "erJt48RkOWWC5A", Cipher.cqw(CipherState, options.StartupScript.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "AJ6qCzLKtyK4CWG5k9H", Cipher.cqw(CipherState, options.ShellMenuText.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "SIr7Z4mFM24Xl21bAK", Cipher.cqw(CipherState, options.ShellMenuCommand.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "xnFfEujiB7i6PTSa7", Cipher.cqw(CipherState, options.ExcludeFilter.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "ioqQrumwf3ErLCE", Cipher.cqw(CipherState, options.IncludeFilter.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "CEurNRFGUssl7nR", Cipher.cqw(CipherState, options.TempFolderPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "RMz0zUiLhkbiY", Cipher.cqw(CipherState, options.LogFolderPath.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "hKXVGWFwbPZZ2", Cipher.cqw(CipherState, options.LogFileName.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "W4dxeZtFF1vnkrNSlGi", Cipher.cqw(CipherState, options.ConfigFileName.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "nzIHuoiTsvxttu", Cipher.cqw(CipherState, options.ServerUrl.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "39pfchXM5elc", Cipher.cqw(CipherState, options.UserName.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "M5PeDxRmR", Cipher.cqw(CipherState, options.AccountName.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "aUVMTBQLdco", Cipher.cqw(CipherState, options.ProfileName.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "jlMt40tadYHYSf", Cipher.cqw(CipherState, options.TimeZoneName.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "SsZ9Kfq7O50h", Cipher.cqw(CipherState, options.RegionCode.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "tNcvJkP8HPQp", Cipher.cqw(CipherState, options.LanguageCode.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "s5ryigbJuHt8kCbqj", Cipher.EncryptText(CipherState, options.LaunchArgs.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "erJt48RkOWWC5A", Cipher.EncryptText(CipherState, options.StartupScript.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "AJ6qCzLKtyK4CWG5k9H", Cipher.EncryptText(CipherState, options.ShellMenuText.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "SIr7Z4mFM24Xl21bAK", Cipher.EncryptText(CipherState, options.ShellMenuCommand.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "xnFfEujiB7i6PTSa7", Cipher.EncryptText(CipherState, options.ExcludeFilter.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "ioqQrumwf3ErLCE", Cipher.EncryptText(CipherState, options.IncludeFilter.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "CEurNRFGUssl7nR", Cipher.EncryptText(CipherState, options.TempFolderPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "RMz0zUiLhkbiY", Cipher.EncryptText(CipherState, options.LogFolderPath.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "hKXVGWFwbPZZ2", Cipher.EncryptText(CipherState, options.LogFileName.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "W4dxeZtFF1vnkrNSlGi", Cipher.EncryptText(CipherState, options.ConfigFileName.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "nzIHuoiTsvxttu", Cipher.EncryptText(CipherState, options.ServerUrl.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "39pfchXM5elc", Cipher.EncryptText(CipherState, options.UserName.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "M5PeDxRmR", Cipher.EncryptText(CipherState, options.AccountName.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "aUVMTBQLdco", Cipher.EncryptText(CipherState, options.ProfileName.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "jlMt40tadYHYSf", Cipher.EncryptText(CipherState, options.TimeZoneName.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "SsZ9Kfq7O50h", Cipher.EncryptText(CipherState, options.RegionCode.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "tNcvJkP8HPQp", Cipher.EncryptText(CipherState, options.LanguageCode.Trim()))
 
         '旧キーの削除
         Call AppStartup.Registry.DeleteValue(StoreSection, SettingKey01, SettingKey05, "DstList")
@@ -722,7 +722,7 @@ Module AppSettings
         Call AppStartup.Registry.DeleteValue(StoreSection, SettingKey01, SettingKey06, "DeCompressFolder")
         Call AppStartup.Registry.DeleteValue(StoreSection, SettingKey01, SettingKey05, "Selectitem")
 
-        ' Numeric settings are stored as plain decimal text, not through Cipher.cqw, and are
+        ' Numeric settings are stored as plain decimal text, not through Cipher.EncryptText, and are
         ' read back with Val.
         result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "bDh84_51KtA", options.DisplayColumns.ToString())
         result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "cbobv1ipsQ", options.RetryCount.ToString())
@@ -734,11 +734,11 @@ Module AppSettings
         result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "ilR4Q17fGtt3", "0")
         result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "kkcrjktt45t3", options.FlagRecurse.ToString())
 
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "fyE4FG9giXomYJ", Cipher.cqw(CipherState, options.IncludedExtensions.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "gyE4FG9giXomYJ", Cipher.cqw(CipherState, options.ExcludedPatterns.Trim()))
-        ' MaxFileSize goes through Cipher.cqw even though it is a number, so LoadOptions must
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "fyE4FG9giXomYJ", Cipher.EncryptText(CipherState, options.IncludedExtensions.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "gyE4FG9giXomYJ", Cipher.EncryptText(CipherState, options.ExcludedPatterns.Trim()))
+        ' MaxFileSize goes through Cipher.EncryptText even though it is a number, so LoadOptions must
         ' decrypt it before Val.
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "mT6fbn9Ujkllc", Cipher.cqw(CipherState, options.MaxFileSize.ToString()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "mT6fbn9Ujkllc", Cipher.EncryptText(CipherState, options.MaxFileSize.ToString()))
         result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "Associate", options.AssociateFlag.ToString())
 
         result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey01, SettingKey05, "bcode_menu", options.ShellMenuFlag.ToString())
@@ -780,7 +780,7 @@ Module AppSettings
     Public Function WriteSetting(ByVal section As String, ByVal subSection As String, ByVal key As String, ByVal value As String) As Integer
 
         Dim result As Integer = 0
-        result = AppStartup.Registry.WriteSetting(StoreSection, section, subSection, key, Cipher.cqw(CipherState, value.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, section, subSection, key, Cipher.EncryptText(CipherState, value.Trim()))
         Return result
     End Function
 
@@ -795,41 +795,41 @@ Module AppSettings
             Exit Sub
         End If
 
-        options.NetFolderPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "aM80Eq7Gj", "")), Cipher.cpj, True)
-        options.OnlineBackupTargets = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Ji3WKOqGHYCg", "")), Cipher.cpj, False)
+        options.NetFolderPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "aM80Eq7Gj", "")), Cipher.SettingsDecryptFailed, True)
+        options.OnlineBackupTargets = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Ji3WKOqGHYCg", "")), Cipher.SettingsDecryptFailed, False)
         ' Fallback order is the current name, then legacy DstList, then the default setting
         ' name, so the list is never empty after a load.
         If options.OnlineBackupTargets.Trim() = "" Then
-            options.OnlineBackupTargets = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "DstList", "")), Cipher.cpj, False)
+            options.OnlineBackupTargets = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "DstList", "")), Cipher.SettingsDecryptFailed, False)
             If options.OnlineBackupTargets.Trim() = "" Then
                 options.OnlineBackupTargets = "標準設定"
             End If
         End If
-        options.PrimaryPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "ZZEcvZtIi5V", "")), Cipher.cpj, False)
+        options.PrimaryPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "ZZEcvZtIi5V", "")), Cipher.SettingsDecryptFailed, False)
         ' An empty PrimaryPath takes the whole list text, not just its first item.
         If options.PrimaryPath.Trim() = "" Then
             options.PrimaryPath = options.OnlineBackupTargets.Trim()
         End If
-        options.SecondaryPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "XnvPIt6kJa_m", "")), Cipher.cpj, False)
-        options.TertiaryPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "rNoLvuuksUm6wxhqn", "")), Cipher.cpj, False)
-        options.ExtraPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "tlvvxb6nrjAq9Eq", "")), Cipher.cpj, False)
-        options.ArchivePath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Obctm0X9g7N3k_t", "")), Cipher.cpj, False)
-        options.CompressFolderPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey06, "AwD5wqqODd", "")), Cipher.cpj, False)
+        options.SecondaryPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "XnvPIt6kJa_m", "")), Cipher.SettingsDecryptFailed, False)
+        options.TertiaryPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "rNoLvuuksUm6wxhqn", "")), Cipher.SettingsDecryptFailed, False)
+        options.ExtraPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "tlvvxb6nrjAq9Eq", "")), Cipher.SettingsDecryptFailed, False)
+        options.ArchivePath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Obctm0X9g7N3k_t", "")), Cipher.SettingsDecryptFailed, False)
+        options.CompressFolderPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey06, "AwD5wqqODd", "")), Cipher.SettingsDecryptFailed, False)
         If options.CompressFolderPath.Trim() = "" Then
-            options.CompressFolderPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey06, "CompressFolder", "")), Cipher.cpj, False)
+            options.CompressFolderPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey06, "CompressFolder", "")), Cipher.SettingsDecryptFailed, False)
         End If
-        options.DeCompressFolderPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey06, "HmlFW9zKXb", "")), False, False)
+        options.DeCompressFolderPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey06, "HmlFW9zKXb", "")), False, False)
         If options.DeCompressFolderPath.Trim() = "" Then
-            options.DeCompressFolderPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey06, "DeCompressFolder", "")), False, False)
+            options.DeCompressFolderPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey06, "DeCompressFolder", "")), False, False)
         End If
-        options.SelectedItem = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Rc9N8GLyUAHoh", "")), False, False)
+        options.SelectedItem = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Rc9N8GLyUAHoh", "")), False, False)
         If options.SelectedItem.Trim() = "" Then
-            options.SelectedItem = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Selectitem", "")), False, False)
+            options.SelectedItem = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Selectitem", "")), False, False)
             If options.SelectedItem.Trim() = "" Then
                 options.SelectedItem = "標準設定"
             End If
         End If
-        indexText = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "MHTjV8X2JY4sao79B9s", "")), False, False)
+        indexText = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "MHTjV8X2JY4sao79B9s", "")), False, False)
         ' A missing index gives 1, the same as CreateDefaultOptions. Val takes the leading
         ' number, so "3x" gives 3 and "x" gives 0.
         If indexText.Trim() = "" Then
@@ -838,25 +838,25 @@ Module AppSettings
             options.SelectedIndex = CInt(Val(indexText))
         End If
 
-        options.LaunchArgs = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "s5ryigbJuHt8kCbqj", "")), False, False)
-        options.StartupScript = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "erJt48RkOWWC5A", "")), False, False)
-        options.ShellMenuText = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "AJ6qCzLKtyK4CWG5k9H", "")), False, False)
-        options.ShellMenuCommand = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "SIr7Z4mFM24Xl21bAK", "")), False, False)
-        options.PreProcessCommand = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "crVW2K8CmR", "")), False, False)
-        options.PostProcessCommand = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Y1oZytUN3ztJUDG", "")), False, False)
-        options.ExcludeFilter = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "xnFfEujiB7i6PTSa7", "")), False, False)
-        options.IncludeFilter = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "ioqQrumwf3ErLCE", "")), False, False)
-        options.TempFolderPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "CEurNRFGUssl7nR", "")), False, False)
-        options.LogFolderPath = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "RMz0zUiLhkbiY", "")), False, False)
-        options.LogFileName = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "hKXVGWFwbPZZ2", "")), False, False)
-        options.ConfigFileName = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "W4dxeZtFF1vnkrNSlGi", "")), False, False)
-        options.ServerUrl = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "nzIHuoiTsvxttu", "")), False, False)
-        options.UserName = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "39pfchXM5elc", "")), False, False)
-        options.AccountName = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "M5PeDxRmR", "")), False, False)
-        options.ProfileName = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "aUVMTBQLdco", "")), False, False)
-        options.TimeZoneName = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "jlMt40tadYHYSf", "")), False, False)
-        options.RegionCode = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "SsZ9Kfq7O50h", "")), False, False)
-        options.LanguageCode = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "tNcvJkP8HPQp", "")), False, False)
+        options.LaunchArgs = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "s5ryigbJuHt8kCbqj", "")), False, False)
+        options.StartupScript = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "erJt48RkOWWC5A", "")), False, False)
+        options.ShellMenuText = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "AJ6qCzLKtyK4CWG5k9H", "")), False, False)
+        options.ShellMenuCommand = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "SIr7Z4mFM24Xl21bAK", "")), False, False)
+        options.PreProcessCommand = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "crVW2K8CmR", "")), False, False)
+        options.PostProcessCommand = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Y1oZytUN3ztJUDG", "")), False, False)
+        options.ExcludeFilter = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "xnFfEujiB7i6PTSa7", "")), False, False)
+        options.IncludeFilter = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "ioqQrumwf3ErLCE", "")), False, False)
+        options.TempFolderPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "CEurNRFGUssl7nR", "")), False, False)
+        options.LogFolderPath = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "RMz0zUiLhkbiY", "")), False, False)
+        options.LogFileName = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "hKXVGWFwbPZZ2", "")), False, False)
+        options.ConfigFileName = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "W4dxeZtFF1vnkrNSlGi", "")), False, False)
+        options.ServerUrl = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "nzIHuoiTsvxttu", "")), False, False)
+        options.UserName = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "39pfchXM5elc", "")), False, False)
+        options.AccountName = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "M5PeDxRmR", "")), False, False)
+        options.ProfileName = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "aUVMTBQLdco", "")), False, False)
+        options.TimeZoneName = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "jlMt40tadYHYSf", "")), False, False)
+        options.RegionCode = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "SsZ9Kfq7O50h", "")), False, False)
+        options.LanguageCode = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "tNcvJkP8HPQp", "")), False, False)
 
         ' These defaults must stay equal to CreateDefaultOptions, so a missing value and a
         ' fresh store agree. CInt throws OverflowException when the stored text is beyond
@@ -869,17 +869,17 @@ Module AppSettings
         options.Reserved = 0
         options.FlagRecurse = CInt(Val(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "kkcrjktt45t3", "0")))
 
-        options.IncludedExtensions = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "fyE4FG9giXomYJ", "")), False, False)
+        options.IncludedExtensions = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "fyE4FG9giXomYJ", "")), False, False)
         ' An empty list loads the built-in list, so these two lists cannot be kept empty
         ' across a save and load.
         If options.IncludedExtensions.Trim() = "" Then
             options.IncludedExtensions = "zip,lzh,cab,jpg,jpeg,png,gif,mp3,mp4,mid,wav,mov,mpg,mpeg,avi,asf"
         End If
-        options.ExcludedPatterns = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "gyE4FG9giXomYJ", "")), False, False)
+        options.ExcludedPatterns = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "gyE4FG9giXomYJ", "")), False, False)
         If options.ExcludedPatterns.Trim() = "" Then
             options.ExcludedPatterns = "Thumbs.db,~$*,DotNetZip*.tmp"
         End If
-        options.MaxFileSize = CLng(Val(Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "mT6fbn9Ujkllc", "")), False, False)))
+        options.MaxFileSize = CLng(Val(Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "mT6fbn9Ujkllc", "")), False, False)))
 
         options.AssociateFlag = CInt(Val(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "Associate", "0")))
         options.ShellMenuFlag = CInt(Val(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey05, "bcode_menu", "0")))
@@ -905,7 +905,7 @@ Module AppSettings
         options.PrimaryButtonCaption = TextCipher.DecryptMarked(CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey07, "PrBtncYgk5", "")), "")
         options.SecondaryButtonCaption = TextCipher.DecryptMarked(CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey01, SettingKey07, "t502miL5B_qw", "")), "")
 
-        If Not Cipher.cpj Then
+        If Not Cipher.SettingsDecryptFailed Then
             ArchiveHelper.Normalize(options)
         End If
     End Sub
@@ -960,14 +960,14 @@ Module AppSettings
 
         ' Only these eight fields are written. ExtraNote, StatusText and Description are not
         ' stored, and LoadEntry leaves them as they were in the structure passed in.
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey11, Cipher.cqw(CipherState, entry.EntryCode.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey09, Cipher.cqw(CipherState, entry.PasswordText.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey10, Cipher.cqw(CipherState, entry.PasswordExtra.Trim()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey12, Cipher.cqw(CipherState, entry.CmpMode.ToString()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey13, Cipher.cqw(CipherState, entry.CmpTool.ToString()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey14, Cipher.cqw(CipherState, entry.CmpFlag.ToString()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey15, Cipher.cqw(CipherState, entry.ExpiryDate.ToString()))
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey16, Cipher.cqw(CipherState, entry.CheckCount.ToString()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey11, Cipher.EncryptText(CipherState, entry.EntryCode.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey09, Cipher.EncryptText(CipherState, entry.PasswordText.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey10, Cipher.EncryptText(CipherState, entry.PasswordExtra.Trim()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey12, Cipher.EncryptText(CipherState, entry.CmpMode.ToString()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey13, Cipher.EncryptText(CipherState, entry.CmpTool.ToString()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey14, Cipher.EncryptText(CipherState, entry.CmpFlag.ToString()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey15, Cipher.EncryptText(CipherState, entry.ExpiryDate.ToString()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey16, Cipher.EncryptText(CipherState, entry.CheckCount.ToString()))
 
     End Sub
 
@@ -979,7 +979,7 @@ Module AppSettings
 
         Dim entryName As String = TextCipher.EncryptTableText(code.Trim(), "")
         Dim result As Integer = 0
-        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey13, Cipher.cqw(CipherState, value.ToString()))
+        result = AppStartup.Registry.WriteSetting(StoreSection, SettingKey02, entryName, SettingKey13, Cipher.EncryptText(CipherState, value.ToString()))
     End Sub
 
     Public Sub LoadEntry(ByVal code As String, ByRef entry As CodeEntry)
@@ -989,15 +989,15 @@ Module AppSettings
         decodeFlag = False
         valueText = ""
 
-        entry.EntryCode = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey11, "")), False, False)
-        entry.PasswordText = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey09, "")), False, False)
-        entry.PasswordExtra = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey10, "")), False, False)
-        entry.CmpMode = CInt(Val(Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey12, "")), False, False)))
+        entry.EntryCode = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey11, "")), False, False)
+        entry.PasswordText = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey09, "")), False, False)
+        entry.PasswordExtra = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey10, "")), False, False)
+        entry.CmpMode = CInt(Val(Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey12, "")), False, False)))
 
         decodeFlag = False
         ' CmpTool ends as 7 when the stored value is empty and the entry has a code.
         ' A stored number is kept; an empty value without a code gives 0.
-        valueText = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey13, "")), decodeFlag, False)
+        valueText = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey13, "")), decodeFlag, False)
         If valueText = "" And Not (entry.EntryCode.Trim() = "") Then
             valueText = (7).ToString()
         ElseIf valueText = "" Then
@@ -1005,11 +1005,11 @@ Module AppSettings
         End If
         entry.CmpTool = CInt(Val(valueText))
 
-        entry.CmpFlag = CInt(Val(Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey14, "")), False, False)))
-        entry.ExpiryDate = CInt(Val(Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey15, "")), False, False)))
+        entry.CmpFlag = CInt(Val(Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey14, "")), False, False)))
+        entry.ExpiryDate = CInt(Val(Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey15, "")), False, False)))
 
         decodeFlag = False
-        valueText = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey16, "")), decodeFlag, False)
+        valueText = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey16, "")), decodeFlag, False)
         ' If decodeFlag is True after the call, the count is read again as the raw stored
         ' number, with default 0.
         If decodeFlag Then
@@ -1034,7 +1034,7 @@ Module AppSettings
     Public Function ReadIntSetting(ByVal code As String) As Integer
 
         Dim entryName As String = TextCipher.EncryptTableText(code.Trim(), "")
-        Return CInt(Val(Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey13, "")), False, False)))
+        Return CInt(Val(Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadSetting(StoreSection, SettingKey02, entryName, SettingKey13, "")), False, False)))
     End Function
 
 #End Region
@@ -1119,7 +1119,7 @@ Module AppSettings
 #Region "連続操作Dbug用"
     ''' <summary>
     ''' The default name equals AttemptKey, so all attempt methods share one record when no key
-    ''' is given. Time and count are written as they are, without Cipher.cqw.
+    ''' is given. Time and count are written as they are, without Cipher.EncryptText.
     ''' </summary>
     Public Sub SaveAttemptState(ByRef record As AttemptRecord, Optional ByVal keyName As String = "T43Eaz4Yc")
         Dim result As Integer = 0
@@ -1204,12 +1204,12 @@ Module AppSettings
     ''' </summary>
     Public Function SaveNetFolder(ByVal folder As String) As Integer
         Dim result As Integer = 0
-        result = AppStartup.Registry.WriteRegistryValue(SkySection, SysKey, WorkKey, SFolderKey, Cipher.cqw(CipherState, folder), NetFolderKey)
+        result = AppStartup.Registry.WriteRegistryValue(SkySection, SysKey, WorkKey, SFolderKey, Cipher.EncryptText(CipherState, folder), NetFolderKey)
         Return result
     End Function
 
     Public Function LoadNetFolder() As String
-        Dim folder As String = Cipher.cqx(CipherState, CStr(AppStartup.Registry.ReadRegistryValue(SkySection, SysKey, WorkKey, SFolderKey, "", NetFolderKey)), False, False)
+        Dim folder As String = Cipher.DecryptText(CipherState, CStr(AppStartup.Registry.ReadRegistryValue(SkySection, SysKey, WorkKey, SFolderKey, "", NetFolderKey)), False, False)
         Return folder
     End Function
 #End Region

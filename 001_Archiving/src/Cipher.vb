@@ -16,7 +16,7 @@ Public Module Cipher
     ''' <summary>復号失敗フラグ(ArchiveFacade 用)</summary>
     Public ErrorFlag As Boolean
     ''' <summary>復号失敗フラグ(AppSettings 用)</summary>
-    Public cpj As Boolean
+    Public SettingsDecryptFailed As Boolean
 
     Private Const IvLength As Integer = 16
 
@@ -87,19 +87,11 @@ Public Module Cipher
         SetKey(state, key)
     End Sub
 
-    Public Sub FormatFTpSet(ByRef state As CipherState, ByVal key As String)
-        SetKey(state, key)
-    End Sub
-
     Public Function Encrypt(ByRef state As CipherState, ByVal plain As String) As String
         Return EncryptText(state, plain)
     End Function
 
     Public Function EncodeString(ByRef state As CipherState, ByVal plain As String) As String
-        Return EncryptText(state, plain)
-    End Function
-
-    Public Function cqw(ByRef state As CipherState, ByVal plain As String) As String
         Return EncryptText(state, plain)
     End Function
 
@@ -112,10 +104,6 @@ Public Module Cipher
     End Function
 
     Public Function DecryptionStr(ByRef state As CipherState, ByVal cipherText As String, ByRef failed As Boolean, ByVal resetFlag As Boolean) As String
-        Return DecryptText(state, cipherText, failed, resetFlag)
-    End Function
-
-    Public Function cqx(ByRef state As CipherState, ByVal cipherText As String, ByRef failed As Boolean, ByVal resetFlag As Boolean) As String
         Return DecryptText(state, cipherText, failed, resetFlag)
     End Function
 #End Region

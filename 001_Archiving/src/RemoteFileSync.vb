@@ -163,7 +163,7 @@ Module RemoteFileSync
 
         loading.Text = "AccessLog 解析準備。。"
         ' FRec must be prepared from locSrvFPth before the first DecryptionStr call in the loop.
-        Call Cipher.FormatFTpSet(FRec, locSrvFPth.Trim)
+        Call Cipher.SetKey(FRec, locSrvFPth.Trim)
 
         loading.Text = "AccessLog 解析中。。"
 
@@ -401,7 +401,7 @@ Module RemoteFileSync
 
         If CInt(Val(part1)) < 1 Then Return 1 ' 認証を行わない
 
-        Call Cipher.FormatFTpSet(FRec, part3.Trim)
+        Call Cipher.SetKey(FRec, part3.Trim)
         cgiHost = part4.Trim ' ホスト
         cgiLoginId = part5.Trim ' ID、PW
         cgiLoginPw = part6.Trim

@@ -101,7 +101,7 @@ Friend Module EngineTestSupport
             AppStartup.MachineKey = keys(0) : AppStartup.MachineName = keys(1) : AppStartup.DataDirectory = keys(2)
             AppStartup.WorkRootDirectory = keys(3) : AppStartup.OutputDirectory = keys(4)
             AppStartup.PwSetDirectory = keys(5) : AppStartup.PwSetLogDirectory = keys(6)
-            Cipher.cpj = False
+            Cipher.SettingsDecryptFailed = False
             If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
         End Try
     End Sub

@@ -35,7 +35,7 @@ Public Class SettingsStoreTests
             AppStartup.MachineKey = savedMachineKey
             AppStartup.MachineName = savedMachineName
             AppStartup.SessionKey = savedSessionKey
-            Cipher.cpj = False
+            Cipher.SettingsDecryptFailed = False
             Cipher.LastDecryptFailed = False
             Cipher.ErrorFlag = False
         End Try
@@ -51,7 +51,7 @@ Public Class SettingsStoreTests
                     Cipher.SetKey(AppSettings.CipherState, key)
                     Dim options As AppSettings.CompressOptions
                     AppSettings.LoadOptions(options)      ' fresh store: defaults, no failure
-                    Assert.False(Cipher.cpj)
+                    Assert.False(Cipher.SettingsDecryptFailed)
                     options.NetFolderPath = "秘密pw1"
                     options.OnlineBackupTargets = "標準設定~!相手先Ａ"
                     options.TertiaryPath = "991231"
@@ -70,7 +70,7 @@ Public Class SettingsStoreTests
 
                     Dim back As AppSettings.CompressOptions
                     AppSettings.LoadOptions(back)
-                    Assert.False(Cipher.cpj)
+                    Assert.False(Cipher.SettingsDecryptFailed)
                     Assert.Equal("秘密pw1", back.NetFolderPath)
                     Assert.Equal("991231", back.TertiaryPath)
                     Assert.Equal(1234567890123L, back.MaxFileSize)
@@ -83,7 +83,7 @@ Public Class SettingsStoreTests
                     ' Another key (another PC, a wrong password): nothing decodes and LoadOptions reports it.
                     Cipher.SetKey(AppSettings.CipherState, key & "x")
                     AppSettings.LoadOptions(back)
-                    Assert.True(Cipher.cpj)
+                    Assert.True(Cipher.SettingsDecryptFailed)
                     Assert.Equal("", back.NetFolderPath)
                     Assert.Equal("", back.TertiaryPath)
                     AppSettings.LoadEntry("相手先Ａ", loaded)
@@ -92,7 +92,7 @@ Public Class SettingsStoreTests
                     Cipher.SetKey(AppSettings.CipherState, key)
                     AppStartup.Registry.WriteSetting(Flags, "nQ7Kj0", "dQihBeX7dW", "aM80Eq7Gj", stored.Substring(0, stored.Length - 4) & "AAA=")
                     AppSettings.LoadOptions(back)
-                    Assert.True(Cipher.cpj)
+                    Assert.True(Cipher.SettingsDecryptFailed)
                     Assert.Equal("", back.NetFolderPath)
                 Next
             End Sub)
