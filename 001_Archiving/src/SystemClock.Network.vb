@@ -7,7 +7,7 @@ Partial Public Class SystemClock
     ''' <param name="reflect">PC の時計へ反映するならば true</param>
     ''' <param name="detail">エラー内容(正常時は "")</param>
     ''' <returns>失敗時は EpochDateText の日付</returns>
-    Private Function dnp(ByVal reflect As Boolean, ByRef detail As Object) As DateTime
+    Private Function GetNetworkTime(ByVal reflect As Boolean, ByRef detail As Object) As DateTime
 
         Dim res As System.Net.WebResponse = Nothing
         Dim value As DateTime

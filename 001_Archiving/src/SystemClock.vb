@@ -33,7 +33,7 @@ Partial Public Class SystemClock
         Do
             Dim result As DateTime
 
-            result = dnp(reflect, detail)
+            result = GetNetworkTime(reflect, detail)
 
             If result = DateTime.Parse(EpochDateText) Then
             Else

@@ -15,7 +15,7 @@
 '       When a login id is given, Login-Id/Login-Pw (or Authorization: Basic) must match it.
 '   GET/HEAD <path>         the file <data folder>/help/<path> (helpindex.htm, helpindex.txt,
 '                           help pages), 404 otherwise.
-'   Every answer carries a Date header (the clock that SystemClock.dnp reads).
+'   Every answer carries a Date header (the clock that SystemClock.GetNetworkTime reads).
 ' Everything it answers comes from the data folder. On start it creates log/ and help/, and
 ' fip_permission.txt holding "127.0.0.1" when that file is missing. Stop it by ending the process.
 Module PwSetServer
