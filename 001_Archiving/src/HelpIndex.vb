@@ -587,11 +587,11 @@ Public Class HelpIndex
         Dim work_msg As String = _baseUrl & matchone
         If mZero = True Then
             work_msg = work_msg.Replace("\", "/")       '\ を / に変換しておく
-            work_msg = ckConvert3DotWeb(work_msg, "/")
+            work_msg = ResolveParentSegments(work_msg, "/")
             If Not KeepsWebRoot(work_msg) Then Return ""
         Else
             work_msg = work_msg.Replace("/", "\")
-            work_msg = ckConvert3DotWeb(work_msg, "\")
+            work_msg = ResolveParentSegments(work_msg, "\")
         End If
 
         Return work_msg
@@ -603,13 +603,13 @@ Public Class HelpIndex
         Dim baseUri As Uri = Nothing
         If Not Uri.TryCreate(_baseUrl.Trim, UriKind.Absolute, baseUri) Then Return True
         If baseUri.Scheme <> Uri.UriSchemeHttp AndAlso baseUri.Scheme <> Uri.UriSchemeHttps Then Return True
-        Dim baseParts() As String = ckConvert3DotWeb(_baseUrl.Trim.Replace("\", "/"), "/").Split("/"c)
+        Dim baseParts() As String = ResolveParentSegments(_baseUrl.Trim.Replace("\", "/"), "/").Split("/"c)
         If baseParts.Length < 2 Then Return False
         Dim root As String = baseParts(0) & "/" & baseParts(1) & "/"
         Return url.StartsWith(root, StringComparison.OrdinalIgnoreCase)
     End Function
 
-    Private Function ckConvert3DotWeb(ByVal p_ConvStr As String, Optional str As String = "/") As String
+    Private Function ResolveParentSegments(ByVal p_ConvStr As String, Optional str As String = "/") As String
         Dim work As String
 
         Dim listMsg() As String = Split(p_ConvStr, str)

@@ -181,7 +181,7 @@ Public Class ServerExchangeTests
                         SettingsJobsTests.Answering(New List(Of String), Sub(f) f.Close(), Sub() help.DisplayHelp("kihon_settei", Nothing, ""))
                         IO.File.Delete(IO.Path.Combine(data, "help", "fcode", index))
                     Next
-                    ' "http:/" is how ckConvert3DotWeb joins it; browsers read it as "http://"
+                    ' "http:/" is how ResolveParentSegments joins it; browsers read it as "http://"
                     Assert.Equal($"http:/127.0.0.1:{port}/fcode/pages/helpindex.txt.html", help.BuildHelpUrl("KIHON_SETTEI"))
                     Assert.Equal("", help.BuildHelpUrl("no_such_key"))
                 Finally
