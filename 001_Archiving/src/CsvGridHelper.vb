@@ -329,8 +329,8 @@ Partial Public Class CsvGridHelper
 
         '----------------------------------------------------------------
         Call RebuildColumnsFromNames(grid, itemMap.Length, columnNames)
-        ' ApplyDefaultGridStyle calls SuspendLayout. ResumeLayout runs only in
-        ' ApplyColumnTypeFormats when perform is True, or in FinalizeGridLayout when redraw is
+        ' ApplyDefaultGridStyle calls SuspendLayout. ResumeLayout runs on the -1 return below,
+        ' in ApplyColumnTypeFormats when perform is True, or in FinalizeGridLayout when redraw is
         ' True.
         Call ApplyDefaultGridStyle(grid)
         '----------------------------------------------------------------
