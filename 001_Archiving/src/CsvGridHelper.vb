@@ -312,8 +312,8 @@ Partial Public Class CsvGridHelper
             ReDim columnNames(itemMap.Length - 1)
             Dim headerFields() As String
             headerFields = New String() {}
-            ' The header is split with level 0 and columnstart 0 and must have exactly
-            ' itemMap.Length fields. Otherwise a message is shown and the import returns -1.
+            ' The header is split with level 0 and columnstart 0 and must hold every field that
+            ' itemMap picks. Otherwise a message is shown and the import returns -1.
             headerFields = SplitMappedCsvRowCore(itemMap, lines(0))
             If headerFields.Length = 0 Then
                 Return -1
@@ -341,7 +341,7 @@ Partial Public Class CsvGridHelper
                 If lines(dgrowcount).Trim() = "" Then
                 Else
                     dgvtop = AddCsvRowCore(grid, itemMap, lines(dgrowcount), level, columnstart)
-                    ' A row whose field count differs from the map aborts the whole import
+                    ' A row without every field that the map picks aborts the whole import
                     ' with -1. Rows already added stay in the grid.
                     If dgvtop < 0 Then
                         grid.ResumeLayout()
@@ -783,9 +783,9 @@ Partial Public Class CsvGridHelper
         ReDim rowValues(columnMap.Length - 1)
 
         j1 = Parser.SplitCsvToArray(csvLine, sourceValues, level, columnstart, ",")
-        ' The split must return exactly as many fields as the map has entries. There is no
-        ' padding or truncation.
-        If j1 <> columnMap.Length Then
+        ' The split must hold every field that the map picks, so a map may take fewer fields than
+        ' the line has. There is no padding.
+        If j1 <= columnMap.Max Then
             MsgBox("CSVの項目数が一致しません。on DGCSV_DGV_CSV行追加" & vbCrLf &
                     "予定の項目数=" & CStr(columnMap.Length) & vbCrLf &
                     "実際の項目数=" & CStr(j1) & vbCrLf &
@@ -814,7 +814,7 @@ Partial Public Class CsvGridHelper
 
         ' Unlike AddCsvRowCore, this split always uses level 0 and columnstart 0.
         j1 = Parser.SplitCsvToArray(csvLine, sourceValues, 0, 0, ",")
-        If j1 <> columnMap.Length Then
+        If j1 <= columnMap.Max Then
             MsgBox("CSVの項目数が一致しません。on DGCSV_DGV_CSV行追加" & vbCrLf &
                     "予定の項目数=" & CStr(columnMap.Length) & vbCrLf &
                     "実際の項目数=" & CStr(j1) & vbCrLf &

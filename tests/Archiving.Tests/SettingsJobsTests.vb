@@ -225,8 +225,8 @@ Public Class SettingsJobsTests
 
     ''' <summary>
     ''' DoublePasswordForm with 相手先登録 ticked registers the typed partner; a zip's entries are
-    ''' listed in ListPickerForm, a non-zip is refused; a release key is refused, even the one
-    ''' that the blank placeholder tables would make for every name.
+    ''' listed in ListPickerForm, a non-zip is refused, a column map picks fields; a release key is
+    ''' refused, even the one that the blank placeholder tables would make for every name.
     ''' </summary>
     <Fact>
     Public Sub AdHocPartnerZipListingAndRefusedKey()
@@ -267,6 +267,12 @@ Public Class SettingsJobsTests
                     End Sub)
                 Assert.Contains("報告.txt", rows)
                 Assert.Contains("b.bin", rows)
+                ' A column map may pick fewer fields than each line holds.
+                Using grid As New DataGridView
+                    Answering(seen, Nothing,
+                        Sub() Assert.Equal(2, New CsvGridHelper().ImportCsvRecords(grid, {2, 0}, New String() {}, New String() {}, "a,b,c" & vbCrLf & "d,e,f", 1, 0, 1)))
+                    Assert.Equal({"c", "a", "f", "d"}, {CStr(grid(0, 0).Value), CStr(grid(1, 0).Value), CStr(grid(0, 1).Value), CStr(grid(1, 1).Value)})
+                End Using
 
                 LicenseModule.Initialize("Fcode", "", "")
                 Dim status = LicenseModule.GetStatusCode()
