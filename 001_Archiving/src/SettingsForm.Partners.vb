@@ -457,7 +457,7 @@ Partial Public Class SettingsForm
 
     ''' <summary>
     ''' Validates the controls, saves the entry and the default-destination setting, and refreshes
-    ''' the screen. It returns -1 on a failed validation, otherwise 1.
+    ''' the screen. It returns -1 on a failed validation or a locked entry, otherwise 1.
     ''' </summary>
     Private Function SaveDestination(ByVal password1 As String, ByVal password2 As String) As Integer
         Dim entry As AppSettings.CodeEntry = Nothing
@@ -545,6 +545,7 @@ Partial Public Class SettingsForm
                 _currentDestination = entry 'この画面で操作している項目を保持（切換や終了時にはコント゛から取込、表示は本項目から行う）
             Else
                 MessageBox.Show("この項目は、ロックされているので、" + vbCrLf + vbCrLf + "変更、登録できません。", "", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return -1
             End If
         End If
 
@@ -566,6 +567,7 @@ Partial Public Class SettingsForm
             ' Unchecking the box on the current default clears the stored default.
             If entry.EntryCode.Trim = _defaultDestination.EntryCode.Trim Then 'デフォルト相手先に指定していた場合、デフォルト相手先をクリア
                 ArchiveFacade.ClearSettings()
+                AppSettings.ResetEntry(_defaultDestination)
             End If
         End If
 

@@ -77,7 +77,7 @@ Public Class SettingsJobsTests
 
     ''' <summary>
     ''' Start-up password set (flag "1", new session key, entries re-saved under it); default partner
-    ''' saved then cleared; list reordered; report only after the start-up password, passwords in
+    ''' saved then cleared, a locked one refused; list reordered; report only after the start-up password, passwords in
     ''' it (the closing Process.Start of the .txt fails on Mono); partner deleted through
     ''' DeleteDestinationForm; set-file export refused at rank 1 (nothing written).
     ''' </summary>
@@ -120,6 +120,18 @@ Public Class SettingsJobsTests
                             def = New AppSettings.CodeEntry
                             ArchiveFacade.LoadSettings(def)
                             Assert.Equal("", def.EntryCode.Trim)
+                            Assert.False(form.OptionThreeCheck.Checked)
+                            Assert.Equal("デフォルト相手先： (無指定)", form.FirstLabel.Text)
+                            ' A locked entry saved with another password is refused, and does not become the default.
+                            Dim locked As New AppSettings.CodeEntry
+                            AppSettings.LoadEntry("太郎'2502", locked)
+                            locked.CmpTool = 7
+                            AppSettings.SaveEntry(locked)
+                            form.OptionThreeCheck.Checked = True
+                            Assert.Equal(-1, CInt(Run(form, "SaveDestination", "other-pw", "")))
+                            ArchiveFacade.LoadSettings(def)
+                            Assert.Equal("", def.EntryCode.Trim)
+                            form.OptionThreeCheck.Checked = False
 
                             form.MainTabControl.SelectedIndex = 4
                             Application.DoEvents()
