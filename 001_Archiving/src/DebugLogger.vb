@@ -81,7 +81,7 @@ Public Class DebugLogger
     End Sub
     Public Sub New(fileName As String, level As Integer, bufferSize As Integer, generations As Integer)
 
-        LogFile = ToTextPath(fileName)
+        If fileName.Trim <> "" Then LogFile = ToTextPath(fileName)
 
         If bufferSize > DefaultBufferSize Then
             LogBuffer = New Text.StringBuilder(bufferSize)
@@ -443,7 +443,7 @@ Public Class DebugLogger
 
         Dim directory, name As String
 
-        directory = IO.Path.GetDirectoryName(fileName)
+        directory = IO.Path.GetDirectoryName(IO.Path.GetFullPath(fileName))
         name = IO.Path.GetFileNameWithoutExtension(fileName)
 
         Return directory & "\" & name & ".txt"

@@ -122,6 +122,28 @@ Public Class StartupJobsTests
         End Try
     End Sub
 
+    ''' <summary>The log Main opens: a bare file name lands in the current folder, and "" in the
+    ''' four-argument form is the default SysLog.txt beside the program, as in the others.</summary>
+    <Fact>
+    Public Sub LogFileLandsWhereItsNameSays()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "log-" & Guid.NewGuid().ToString("N"))
+        Dim cwd = Environment.CurrentDirectory
+        Try
+            IO.Directory.CreateDirectory(dir)
+            Environment.CurrentDirectory = dir
+            Dim bare As New DebugLogger("Bare.log")
+            Assert.True(IO.File.Exists(dir & "/Bare.txt"))
+            Dim byDefault As New DebugLogger("", 0, 0, 0)
+            Assert.True(IO.File.Exists(Application.StartupPath & "/SysLog.txt"))
+        Finally
+            Environment.CurrentDirectory = cwd
+            IO.Directory.Delete(dir, True)
+            For Each f In IO.Directory.GetFiles(Application.StartupPath, "SysLog*")
+                IO.File.Delete(f)
+            Next
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Update package: it is extracted with the fixed package password (a placeholder here), so a
     ''' package made with any other password is refused with a box and nothing is copied; a file not
