@@ -324,6 +324,7 @@ Public Class HelpIndex
 
                 '---------------------------------------------------------------------------
                 'Web にアクセスできない場合　Startup folder のファイルを読む
+                _isEnabled = (_accessMode >= 0)     ' 取得失敗で無効にされたので、Configure と同じ判定に戻す
                 pLocalFileTmp = Application.StartupPath & IndexFileHtm
                 pLocalFileTmp = pLocalFileTmp.Replace("/", "\")
                 rRow = LoadIndexFile(pLocalFileTmp, pLocalFile)
@@ -639,6 +640,7 @@ Public Class HelpIndex
         Else
             work = _utilities.TrimPrefix(work, str)
         End If
+        If p_ConvStr.StartsWith(str & str) Then work = str & work     ' \\server\share の先頭は二つ残す
 
         Return work
     End Function

@@ -131,7 +131,8 @@ Public Class ServerExchangeTests
             End Sub)
     End Sub
 
-    ''' <summary>The proxy settings test and save the proxy choice; the help index is then fetched through it (.htm missing, .txt used) and builds the page URL.</summary>
+    ''' <summary>The proxy settings test and save the proxy choice; the help index is then fetched through it (.htm missing, .txt used) and builds the page URL;
+    ''' without a server index the one beside the program serves; a share path keeps its leading \\.</summary>
     <Fact>
     Public Sub ProxyChoiceIsSavedAndHelpIndexFetchedThroughIt()
         WithServer(
@@ -184,6 +185,20 @@ Public Class ServerExchangeTests
                     ' "http:/" is how ResolveParentSegments joins it; browsers read it as "http://"
                     Assert.Equal($"http:/127.0.0.1:{port}/fcode/pages/helpindex.txt.html", help.BuildHelpUrl("KIHON_SETTEI"))
                     Assert.Equal("", help.BuildHelpUrl("no_such_key"))
+                    ' No index on the server: the one beside the program is read, and its pages open.
+                    Dim besideProgram = Application.StartupPath & "/helpindex.txt"
+                    IO.File.WriteAllText(besideProgram, "kihon_settei=pages/local.html" & vbCrLf)
+                    Try
+                        help = New HelpIndex(o.HelpUrl, o.SelectedIndex, o.LaunchArgs, o.StartupScript, o.ShellMenuText, "")
+                        SettingsJobsTests.Answering(New List(Of String), Sub(f) f.Close(), Sub() help.DisplayHelp("kihon_settei", Nothing, ""))
+                        Assert.Equal($"http:/127.0.0.1:{port}/fcode/pages/local.html", help.BuildHelpUrl("kihon_settei"))
+                    Finally
+                        IO.File.Delete(besideProgram)
+                    End Try
+                    ' A help folder on a share keeps its leading \\.
+                    help = New HelpIndex("\\server\share\help")
+                    help.ParseIndex("kihon_settei=pages\kihon.html")
+                    Assert.Equal("\\server\share\help\pages\kihon.html", help.BuildHelpUrl("kihon_settei"))
                 Finally
                     AppSettings.ClearStartupSettings()
                 End Try
