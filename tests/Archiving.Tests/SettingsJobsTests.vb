@@ -77,9 +77,9 @@ Public Class SettingsJobsTests
 
     ''' <summary>
     ''' Start-up password set (flag "1", new session key, entries re-saved under it); default partner
-    ''' saved then cleared, a locked one refused; list reordered; report only after the start-up password, passwords in
-    ''' it (the closing Process.Start of the .txt fails on Mono); partner deleted through
-    ''' DeleteDestinationForm; set-file export refused at rank 1 (nothing written).
+    ''' saved then cleared, a locked one refused; list reordered; report only after the start-up
+    ''' password, passwords in it (the closing Process.Start of the .txt fails on Mono); partner
+    ''' deleted through DeleteDestinationForm; set-file export refused at rank 1 (nothing written).
     ''' </summary>
     <Fact>
     Public Sub PartnerJobsAndStartupPassword()
